@@ -1,0 +1,102 @@
+using System;
+using System.ComponentModel;
+using System.Web;
+using System.Web.UI;
+using System.Web.UI.WebControls;
+using System.Web.UI.HtmlControls;
+
+namespace XMLChapterVB
+{
+	/// <summary>
+	/// Summary description for ConfigReaderTest.
+	/// </summary>
+	public class ConfigReaderTest : System.Web.UI.Page
+	{
+		private System.Web.UI.WebControls.Label _lblOutput;
+		private System.Web.UI.WebControls.Button _btnSubmit;
+		private object designerPlaceholderDeclaration;
+
+		#region " Web Form Designer Generated Code "
+
+			public ConfigReaderTest()
+			{
+				this.Load += new EventHandler(Page_Load);
+				this.Init += new EventHandler(Page_Init);
+			}
+
+			//This call is required by the Web Form Designer.
+			[System.Diagnostics.DebuggerStepThrough()]
+			private void InitializeComponent()
+			{
+			}
+
+			protected virtual System.Web.UI.WebControls.Button btnSubmit
+			{
+				get { return _btnSubmit; }
+				[System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.Synchronized)]
+				set
+				{
+					if (!(_btnSubmit == null))
+					{
+						_btnSubmit.Click -= new EventHandler(btnSubmit_Click);
+					}
+					_btnSubmit = value;
+					if (!(_btnSubmit == null))
+					{
+						_btnSubmit.Click += new EventHandler(btnSubmit_Click);
+					}
+				}
+			}
+
+			protected virtual System.Web.UI.WebControls.Label lblOutput
+			{
+				get { return _lblOutput; }
+				[System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.Synchronized)]
+				set
+				{
+					if (!(_lblOutput == null))
+					{
+					}
+					_lblOutput = value;
+					if (!(_lblOutput == null))
+					{
+					}
+				}
+			}
+
+			private void Page_Init(System.Object sender, System.EventArgs e)
+			{
+				//CODEGEN: This method call is required by the Web Form Designer
+				//Do not modify it using the code editor.
+				InitializeComponent();
+			}
+
+		#endregion '
+		#region " Event Handlers "
+
+			private void Page_Load(System.Object sender, System.EventArgs e)
+			{
+
+			}
+
+			private void btnSubmit_Click(System.Object sender, System.EventArgs e)
+			{
+				string connString;
+
+				//Retrieve the name of the computer where the ASP.NET application is being executed.
+				string server = Request.UserHostName;
+
+				//Pass in this string value to the GetConnectionString method to lookup the connection
+				//string.
+				connString = ConfigReader.GetConnectionString(server);
+
+				//Pass in this server name value to the ConfigReader.GetServerType method which
+				//returns the ServerType enumeration value.
+				lblOutput.Text = ConfigReader.GetServerType(server).ToString();
+
+				lblOutput.Text += "<br />Connection String: " + connString;
+			}
+
+		#endregion
+	}
+}

@@ -13,7 +13,7 @@ Imports System.ComponentModel
 ''' request is authenticated.
 ''' </summary>
 Public Class SignIn
-  Inherits System.Web.UI.UserControl
+  Inherits IndieValidatedUserControl
 
 #Region " Web Form Designer Generated Code "
 
@@ -43,33 +43,9 @@ Public Class SignIn
   End Sub
 
   Private Sub SignInButton_Click(ByVal sender As Object, ByVal e As EventArgs) Handles SignInButton.Click
-    Dim [mybase] As System.Web.UI.WebControls.BaseValidator
-    Dim ctrl As Control
-    Dim vIsValid As Boolean = True
-
-    ' This class inherits UserControl, not IndieValidatedUserControl, so the same check is
-    ' repeated here. Only this control's own validators can block sign-in.
-    For Each [mybase] In Me.Page.Validators
-      ' Firstly check that the validator really belongs to
-      ' the control (by checking the controlToValidate
-      ' property of the validator against the names of the
-      ' controls on the page)
-
-      ctrl = FindControl([mybase].ControlToValidate)
-
-      If Not ctrl Is Nothing Then
-        ' Validate is called here so the result does not depend on the page having run
-        ' Page.Validate.
-        [mybase].Validate()
-
-        If Not [mybase].IsValid Then
-          vIsValid = False
-        End If
-      End If
-    Next
-
-
-    If vIsValid Then
+    ' IsValid (IndieValidatedUserControl) counts only this control's own validators, so only
+    ' they can block sign-in.
+    If IsValid Then
       ' Checks the credentials against the accounts in the application's configuration. A failed
       ' check leaves the form shown with no message.
       If FormsAuthentication.Authenticate(UsernameTextBox.Text, _

@@ -7,6 +7,8 @@ Imports System.Text.RegularExpressions
 ''' </summary>
 Public Class Browser
     Public Const Site As String = "http://localhost/"
+    ' The forms authentication cookie's name under Mono.
+    Public Const AuthCookie As String = ".MONOAUTH"
     Public ReadOnly Cookies As New CookieContainer()
     Private ReadOnly client As HttpClient
     Public Property Url As Uri
@@ -20,7 +22,7 @@ Public Class Browser
     End Sub
 
     Public Function [Get](path As String) As String
-        Return Send(New HttpRequestMessage(HttpMethod.Get, New Uri(If(Url, New Uri(Site)), path)))
+        Return Send(New HttpRequestMessage(HttpMethod.Get, New Uri(New Uri(Site), path)))
     End Function
 
     ''' <summary>Posts the last page's form back with __EVENTTARGET set and the given name, value pairs.</summary>
@@ -35,6 +37,20 @@ Public Class Browser
         Next
         Dim action = WebUtility.HtmlDecode(Regex.Match(Html, "<form [^>]*action=""([^""]*)""").Groups(1).Value)
         Return Send(New HttpRequestMessage(HttpMethod.Post, New Uri(Url, action)) With {.Content = New FormUrlEncodedContent(form)})
+    End Function
+
+    ''' <summary>Opens a page that hosts the SignIn user control as SignIn1 and signs in with it.</summary>
+    Public Function SignIn(page As String, user As String, password As String) As String
+        [Get](page)
+        Return PostBack("SignIn1$SignInButton", "SignIn1$UsernameTextBox", user, "SignIn1$PasswordTextBox", password)
+    End Function
+
+    Public Function SignOut() As String
+        Return PostBack("SignIn1$SignOutButton")
+    End Function
+
+    Public Function Cookie(name As String) As Cookie
+        Return Cookies.GetCookies(New Uri(Site))(name)
     End Function
 
     Private Function Send(request As HttpRequestMessage) As String

@@ -57,4 +57,14 @@ Public Class signin
         End If
     End Sub
 
+    ''' <summary>
+    ''' Signs in against the accounts in web.config and returns to the refused page; a wrong name
+    ''' or password shows the form again.
+    ''' </summary>
+    Private Sub SignInButton_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles SignInButton.Click
+        If FormsAuthentication.Authenticate(UsernameTextBox.Text, PasswordTextBox.Text) Then
+            FormsAuthentication.RedirectFromLoginPage(UsernameTextBox.Text, False)
+        End If
+    End Sub
+
 End Class

@@ -51,10 +51,14 @@ Public Class [Global]
     End Sub
 
     ''' <summary>
-    ''' Empty, so Context.User keeps no roles from BusinessLogic.GetRoles.
+    ''' Gives a signed-in user the roles from BusinessLogic.GetRoles, so the role rules in
+    ''' web.config apply to it.
     ''' </summary>
     Sub Application_AuthenticateRequest(ByVal sender As Object, ByVal e As EventArgs)
         ' Fires upon attempting to authenticate the use
+        If Request.IsAuthenticated Then
+            Context.User = New System.Security.Principal.GenericPrincipal(Context.User.Identity, BusinessLogic.GetRoles(Context.User.Identity.Name))
+        End If
     End Sub
 
     Sub Application_Error(ByVal sender As Object, ByVal e As EventArgs)

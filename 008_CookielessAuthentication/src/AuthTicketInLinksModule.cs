@@ -1,5 +1,6 @@
 using System;
 using System.Web;
+using System.Web.Security;
 
 namespace CookielessAuthentication
 {
@@ -12,6 +13,7 @@ namespace CookielessAuthentication
 
     public void Init(HttpApplication context)
     {
+      context.BeginRequest += new EventHandler(this.Application_BeginRequest);
       context.EndRequest += new EventHandler(this.Application_EndRequest);
     }
 
@@ -23,6 +25,13 @@ namespace CookielessAuthentication
     {
       HttpApplication app = (HttpApplication)source;
       app.Context.Response.BufferOutput = true;
+      // A request that carries the ticket in its query string gets it added to the page's links.
+      string ticket = app.Context.Request.QueryString[FormsAuthentication.FormsCookieName];
+      if (ticket != null)
+      {
+        HttpResponse response = app.Context.Response;
+        response.Filter = new AddAuthTicketToUrlsFilter(response.Filter, response.ContentEncoding, FormsAuthentication.FormsCookieName, ticket);
+      }
     }
 
     private void Application_EndRequest(Object source, EventArgs args)

@@ -253,7 +253,7 @@ namespace CookielessAuthentication
           }
           appendedQsStringBuilder.Append(FormsAuthentication.FormsCookieName);
           appendedQsStringBuilder.Append("=");
-          appendedQsStringBuilder.Append(authTicketString);
+          appendedQsStringBuilder.Append(HttpUtility.UrlEncode(authTicketString));
 
           Response.Redirect(appendedQsStringBuilder.ToString());
         }

@@ -36,6 +36,25 @@ namespace CookielessAuthentication
 
     public void Application_AuthenticateRequest(Object sender, EventArgs e)
     {
+      // FormsAuthenticationModule reads the ticket from the cookie only; a client without cookies
+      // carries it in the query string under the cookie's name.
+      string ticketString = Request.QueryString[FormsAuthentication.FormsCookieName];
+      if (ticketString != null && !Request.IsAuthenticated)
+      {
+        FormsAuthenticationTicket ticket = null;
+        try
+        {
+          ticket = FormsAuthentication.Decrypt(ticketString);
+        }
+        catch (Exception)
+        {
+          // An unreadable ticket leaves the request anonymous, as an unreadable cookie does.
+        }
+        if (ticket != null && !ticket.Expired)
+        {
+          Context.User = new GenericPrincipal(new FormsIdentity(ticket), new string[0]);
+        }
+      }
     }
 
     public void Application_Error(Object sender, EventArgs e)

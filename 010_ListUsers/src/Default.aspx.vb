@@ -1,12 +1,17 @@
 ''' <summary>
-''' Page_Load is empty, so this class adds no per-request behaviour beyond the designer
-''' initialisation.
+''' Lists the visitors that Global and SignIn keep in application state: the number of anonymous
+''' sessions and the names of the signed-in users.
 ''' </summary>
 Public Class _default
     Inherits System.Web.UI.Page
 
-    Private Sub Page_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Protected WithEvents AnonymousUsersLabel As System.Web.UI.WebControls.Label
+    Protected WithEvents SignedInUsersList As System.Web.UI.WebControls.BulletedList
 
+    Private Sub Page_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+        AnonymousUsersLabel.Text = CStr(Application("AnonymousUsers"))
+        SignedInUsersList.DataSource = CType(Application("SignedInUsers"), System.Collections.Hashtable).Values
+        SignedInUsersList.DataBind()
     End Sub
 
 

@@ -64,7 +64,7 @@ namespace XMLChapterVB
 			HttpContext ctx = HttpContext.Current;
 
 			//See if the config doc has been previously cached
-			if (ctx.Cache.Get("ServerConfig")==null)
+			if (ctx.Cache.Get("ServerConfigFile")==null)
 			{
 				XmlTextReader xmlReader = null;
 
@@ -87,8 +87,8 @@ namespace XMLChapterVB
 					// to make cache dependency work, you must specify a key file
 					CacheDependency cacheDependency = new CacheDependency (new string[]{xmlPath1});
 
-					// Cache the ServerConfig xpath document
-					ctx.Cache.Insert ("ServerConfig", config, cacheDependency);
+					// Cache the deserialized ServerConfig under a key of its own (ConfigReader caches the XPathDocument)
+					ctx.Cache.Insert ("ServerConfigFile", config, cacheDependency);
 
 					return config;
 				}
@@ -104,7 +104,7 @@ namespace XMLChapterVB
 			}
 
 			//Return the value found in the Cache object.
-			return (ServerConfig) ctx.Cache.Get("ServerConfig");
+			return (ServerConfig) ctx.Cache.Get("ServerConfigFile");
 	
 		}
 			

@@ -75,7 +75,7 @@ namespace XMLChapterVB
         {
             //First let's use the XmlTextReader to view the files
             XmlTextReader xtr;
-            string sNewsURL = "http://p.moreover.com/cgi-local/page?c=XML%20and%20metadata%20news&o=xml";
+            string sNewsURL = System.Configuration.ConfigurationSettings.AppSettings["NewsFeed"];
             StringWriter sOut = new StringWriter();
             XmlTextWriter tw = new XmlTextWriter(sOut);
             tw.Formatting = System.Xml.Formatting.Indented;

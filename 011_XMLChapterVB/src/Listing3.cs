@@ -87,7 +87,7 @@ namespace XMLChapterVB
 
         private void Page_Load(object sender, System.EventArgs e)
         {
-            string sNewsURL = "http://p.moreover.com/cgi-local/page?c=XML%20and%20metadata%20news&o=xml";
+            string sNewsURL = System.Configuration.ConfigurationSettings.AppSettings["NewsFeed"];
             DataSet ds;
 
             ds = new DataSet();

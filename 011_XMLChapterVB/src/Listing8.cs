@@ -128,6 +128,8 @@ namespace XMLChapterVB
                 AuthorFName = nodes.Current.Value;
                 nodes.Current.MoveToNext();
                 AuthorLName = nodes.Current.Value;
+                // Back to the author element, so that the iterator goes on to the next author.
+                nodes.Current.MoveToParent();
 
                 sb.Append(AuthorFName + " " + AuthorLName + "<br />");
 

@@ -1,0 +1,181 @@
+using System;
+using System.IO;
+using System.Text.RegularExpressions;
+using System.Xml;
+using System.Xml.Schema;
+using Xunit;
+
+namespace SiteTests
+{
+    /// <summary>005 XMLChapterCS and 011 XMLChapterVB: the XML listing pages and the schema validator.</summary>
+    public class XmlChapterTests
+    {
+        private const string Feed = "http://localhost/XMLChapterVB/news/";
+
+        private static string Page(string path)
+        {
+            return new Browser().Get(path);
+        }
+
+        private static void InOrder(string html, params string[] texts)
+        {
+            int at = -1;
+            foreach (string text in texts)
+            {
+                int next = html.IndexOf(text, StringComparison.Ordinal);
+                Assert.True(next > at, text + " is missing or out of order");
+                at = next;
+            }
+        }
+
+        [Fact]
+        public void HeadlinesSortedAtoZWithTheirLinks()
+        {
+            string cs = Page("005_XMLChapterCS/Listing9.aspx");
+            InOrder(cs, "<a href=\"" + Feed + "feeds.htm\">Feeds &amp; readers: why xml won</a>", "Markets close higher",
+                "New XSLT processor released", "<a href=\"" + Feed + "schemas.htm\">XML schemas in practice</a>");
+            InOrder(Page("XMLChapterVB/Listing9.aspx"), "Feeds & readers", "Markets close higher", "New XSLT processor released", "XML schemas in practice");
+        }
+
+        [Fact]
+        public void TheFeedNewestFirstAsLinksAndInAGrid()
+        {
+            InOrder(Page("XMLChapterVB/Listing1.1.aspx"),
+                "<a href=\"" + Feed + "feeds.htm\">Feeds & readers: why xml won</a></td><td>12/15/26 3:04:05 PM</td>",
+                "Markets close higher</a></td><td>12/15/26 8:45:10 AM", "XML schemas in practice", "New XSLT processor released");
+            InOrder(Page("XMLChapterVB/Listing1.2.aspx"), "<td>harvest_time</td>", "<td>Feeds & readers: why xml won</td>",
+                "<td>Markets close higher</td>", "<td>XML schemas in practice</td>", "<td>New XSLT processor released</td>");
+        }
+
+        [Fact]
+        public void NamespacedQueriesFindTheHeadlinesAndPlainOnesNone()
+        {
+            InOrder(Page("XMLChapterVB/Listing1.3.aspx"), "<span id=\"lblOutput\">XML schemas in practice<br />", "Markets close higher<br /></span>");
+            foreach (string page in new[] { "Listing1.4.aspx", "Listing1.5.aspx" })
+            {
+                string html = Page("XMLChapterVB/" + page);
+                Assert.Contains("<span id=\"lblLocalNS\">XML schemas in practice<br />Feeds & readers: why xml won<br />", html);
+                Assert.Contains("<span id=\"lblNoNamespace\"></span>", html);
+            }
+        }
+
+        [Theory]
+        [InlineData("Listing1.6.aspx", "Prod<br />Connection String: server=prod-db.example.test;database=Northwind;user id=web")]
+        [InlineData("Listing1.7.aspx", "server=prod-db.example.test;database=Northwind;user id=web<br />SMTP Server: smtp.example.test<br />Proxy Server: proxy.example.test")]
+        public void TheButtonShowsTheServerSettingsForTheVisitorsHost(string page, string shown)
+        {
+            // Both readers cache the configuration; each must find its own object after the other ran.
+            foreach (string first in new[] { "Listing1.6.aspx", "Listing1.7.aspx", page })
+            {
+                var browser = new Browser();
+                browser.Get("XMLChapterVB/" + first);
+                browser.PostBack("", "btnSubmit", "Read the configuration");
+                Assert.Contains("<span id=\"lblOutput\">", browser.Html);
+            }
+            var reader = new Browser();
+            reader.Get("XMLChapterVB/" + page);
+            reader.PostBack("", "btnSubmit", "Read the configuration");
+            Assert.Contains("<span id=\"lblOutput\">" + shown + "</span>", reader.Html);
+        }
+
+        [Fact]
+        public void ListAndDataListShowTheHeadlinesAboutXml()
+        {
+            string list = Page("XMLChapterVB/Listing2.aspx");
+            Assert.Equal(2, Regex.Matches(list, "<li>").Count);
+            InOrder(list, "<a href=\"" + Feed + "schemas.htm\" target=\"_blank\">XML schemas in practice</a>", "why xml won</a>");
+            string dataList = Page("XMLChapterVB/Listing3.aspx");
+            Assert.Equal(2, Regex.Matches(dataList, "<a href=").Count);
+            InOrder(dataList, "<a href=\"" + Feed + "schemas.htm\">XML schemas in practice</a>", "why xml won</a>");
+            Assert.Contains("<span id=\"lblError\"></span>", dataList);
+        }
+
+        [Fact]
+        public void AttributesAndTheSecuredDocumentAreRead()
+        {
+            Assert.Contains("<span id=\"lblOutput\">id = 2<br />name = John Doe<br /></span>", Page("XMLChapterVB/Listing4.aspx"));
+            Assert.Contains("<span id=\"lblOutput\">Parsed secured document.</span>", Page("XMLChapterVB/Listing5.aspx"));
+        }
+
+        [Fact]
+        public void TheTransformedFormPostsBackItsValuesEncoded()
+        {
+            var browser = new Browser();
+            browser.Get("XMLChapterVB/Listing6.aspx");
+            Assert.Contains("<form method=\"post\" action=\"Listing6.aspx\">", browser.Html);
+            Assert.Contains("<label>E-mail: <input type=\"text\" name=\"email\"></label>", browser.Html);
+            browser.PostBack("", "firstName", "<b>Ann</b>", "email", "ann@example.test");
+            Assert.Contains("firstName=&lt;b&gt;Ann&lt;/b&gt;<br />", browser.Html);
+            Assert.Contains("email=ann@example.test<br />", browser.Html);
+        }
+
+        [Fact]
+        public void BooksWithTheirAuthorsPricesAndOtherBooks()
+        {
+            InOrder(Page("XMLChapterVB/Listing8.aspx"),
+                "The Quiet Harbour<br />Ada Marlow<br />$8.99<br /><i>Other Books:</i> <br />Winter Lights<br /><p />",
+                "Winter Lights<br />Ada Marlow<br />$11.50<br /><i>Other Books:</i> <br />The Quiet Harbour<br /><p />",
+                "Markup for Everyone<br />Tom Reyes<br />Lena Ortiz<br />$29.95<br /><i>Other Books:</i> <br />None<p />");
+        }
+
+        [Fact]
+        public void ValidationAndCdataPages()
+        {
+            Assert.Contains("<b>Validation was SUCCESSFUL!</b>", Page("XMLChapterVB/Listing18.aspx"));
+            string html = Page("XMLChapterVB/Listing23.aspx");
+            Assert.Contains("&lt;headElement&gt;Welcome &amp;amp; hello&lt;/headElement&gt;", html);
+            Assert.Contains("&lt;headElement&gt;&lt;![CDATA[Welcome &amp; hello]]&gt;&lt;/headElement&gt;", html);
+            Assert.Contains("&lt;bodyElement&gt;&lt;![CDATA[Prices start at &lt;10 dollars&gt;]]&gt;&lt;/bodyElement&gt;", html);
+        }
+
+        private const string Schema =
+            "<xs:schema xmlns:xs='http://www.w3.org/2001/XMLSchema'><xs:element name='order'><xs:complexType><xs:sequence>" +
+            "<xs:element name='qty' type='xs:int' maxOccurs='unbounded' /></xs:sequence></xs:complexType></xs:element></xs:schema>";
+
+        private static XMLChapterCS.XmlValidationStatus Validate(string xml, bool logError, string logFile)
+        {
+            var schemas = new XmlSchemaCollection();
+            schemas.Add(null, new XmlTextReader(new StringReader(Schema)));
+            return new XMLChapterCS.XmlValidator().Validate(new StringReader(xml), schemas, null, logError, logFile);
+        }
+
+        [Fact]
+        public void TheValidatorPassesAValidDocumentAndReportsEachFault()
+        {
+            var valid = Validate("<order><qty>1</qty><qty>2</qty></order>", false, null);
+            Assert.True(valid.Status);
+            Assert.Equal("", valid.ErrorMessages);
+
+            var invalid = Validate("<order>\n<qty>one</qty>\n<qty>two</qty>\n</order>", false, null);
+            Assert.False(invalid.Status);
+            Assert.Equal(2, Regex.Matches(invalid.ErrorMessages, @" Line: \d+ Column:\d+").Count);
+            Assert.Contains(" Line: 2 Column:", invalid.ErrorMessages);
+            Assert.Contains(" Line: 3 Column:", invalid.ErrorMessages);
+        }
+
+        [Fact]
+        public void WithLogErrorTheFaultsGoToTheLogFile()
+        {
+            string log = Path.GetTempFileName();
+            try
+            {
+                var status = Validate("<order><qty>one</qty></order>", true, log);
+                Assert.False(status.Status);
+                Assert.Equal("", status.ErrorMessages);
+                string written = File.ReadAllText(log);
+                Assert.Contains("Validation error in XML: ", written);
+                Assert.Contains("Line: 1 Position: ", written);
+            }
+            finally
+            {
+                File.Delete(log);
+            }
+        }
+
+        [Fact]
+        public void ADocumentThatIsNoXmlFailsValidation()
+        {
+            Assert.False(Validate("<order><qty>1</qty>", false, null).Status);
+        }
+    }
+}

@@ -1,0 +1,2 @@
+<%@ Control AutoEventWireup="false" Inherits="MasterPages.FooterTemplate" %>
+<div class="footer">Page templates example site</div>

@@ -1,0 +1,5 @@
+namespace MasterPages {
+	public partial class MasterPageControlDynamic {
+		private SAMS.PageTemplates.MasterPageControlDynamic _tctl3;
+	}
+}

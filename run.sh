@@ -65,11 +65,9 @@ CONF
   echo $! >> "$state/pids"
   nginx -c "$state/nginx.conf" -p "$state" > "$state/nginx.log" 2>&1 &
   echo $! >> "$state/pids"
-  for stub in "$top"/stubs/*/run-stub.sh; do
-    [[ -f $stub ]] || continue
-    bash "$stub" > "$state/$(basename "$(dirname "$stub")").log" 2>&1 &
-    echo $! >> "$state/pids"
-  done
+  # The SQL Server stand-in for 011's Listing19 and Listing20 (its ConnStr setting points here).
+  dotnet "$top/stubs/SqlServer/bin/Debug/net10.0/SqlServer.dll" "$top/stubs/SqlServer/seed.sql" > "$state/sqlserver.log" 2>&1 &
+  echo $! >> "$state/pids"
   for _ in $(seq 60); do
     curl -sf -o /dev/null http://localhost/013_Hashing/Default.aspx && break
     sleep 1

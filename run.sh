@@ -7,7 +7,6 @@
 set -euo pipefail
 top=$(cd "$(dirname "$0")" && pwd)
 state=$top/.run
-export MONO_IOMAP=all
 
 stop() {
   [[ -f $state/pids ]] || return 0

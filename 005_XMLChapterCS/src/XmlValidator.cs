@@ -52,6 +52,8 @@ namespace XMLChapterCS
 					vReader = new XmlValidatingReader(xmlReader.ReadOuterXml(),XmlNodeType.Element, inContext);
 					// Set the validation type to DTD. 
 					vReader.ValidationType = ValidationType.DTD; 
+					// Read the DTD that the context names.
+					vReader.XmlResolver = new XmlUrlResolver();
 				} //end if
 					// Otherwise a validation against a schema will be done.
 				else 

@@ -84,7 +84,7 @@ namespace XMLChapterVB
 				string connString;
 
 				//Retrieve the name of the computer where the ASP.NET application is being executed.
-				string server = Request.UserHostName;
+				string server = Request.Url.Host;
 
 				//Pass in this string value to the GetConnectionString method to lookup the connection
 				//string.

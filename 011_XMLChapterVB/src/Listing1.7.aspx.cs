@@ -91,7 +91,7 @@ namespace XMLChapterVB
 			config = ConfigFileReader.GetConfig();
 
 			//Given the server that the user is running on, look up the connection string.
-			connString = ConfigFileReader.GetConnectionString(Request.UserHostName);
+			connString = ConfigFileReader.GetConnectionString(Request.Url.Host);
 
 			lblOutput.Text = connString + "<br />";
 			lblOutput.Text += "SMTP Server: " + config.SmtpServer.Name + "<br />";

@@ -48,6 +48,8 @@ namespace XMLChapterVB
 							tableName = src.Name;
 							xtw.WriteStartElement(tableName);
 							xtw.WriteAttributes(src, false); 
+							if (src.IsEmptyElement)
+								xtw.WriteEndElement();
 							break; 
 						case XmlNodeType.Text:
 							if (Array.BinarySearch(cdataSections, tableName ) < 0)

@@ -1,1 +1,1 @@
-<%@ Page AutoEventWireup="false" Inherits="XMLChapterVB.Listing6" ValidateRequest="false" %>
+<%@ Page AutoEventWireup="false" Inherits="XMLChapterVB.Listing6" %>

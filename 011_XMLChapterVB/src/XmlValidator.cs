@@ -59,7 +59,7 @@ namespace XMLChapterVB
                 }
                 else
                 {
-                    this._validationErrors = args.Message + 
+                    this._validationErrors += args.Message + 
                         " Line: " + xmlReader.LineNumber + " Column:" + xmlReader.LinePosition + "\n" + "\n";
                 }
             }
@@ -110,6 +110,8 @@ namespace XMLChapterVB
 
                       vReader = new XmlValidatingReader(xmlReader.ReadOuterXml(), System.Xml.XmlNodeType.Element, pc);
                       vReader.ValidationType = System.Xml.ValidationType.DTD;
+                      //read the DTD that the context names
+                      vReader.XmlResolver = new System.Xml.XmlUrlResolver();
 
 
                     }

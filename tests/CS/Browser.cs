@@ -20,6 +20,8 @@ namespace SiteTests
         public Uri Url { get; private set; }
         public string Html { get; private set; }
         public HttpStatusCode Status { get; private set; }
+        /// <summary>The server name that requests carry in their Host header; the site's own when null.</summary>
+        public string Host { get; set; }
 
         public Browser(bool keepCookies = true)
         {
@@ -46,6 +48,7 @@ namespace SiteTests
 
         private string Send(HttpRequestMessage request)
         {
+            request.Headers.Host = Host;
             using (var response = client.SendAsync(request).Result)
             {
                 Url = response.RequestMessage.RequestUri;

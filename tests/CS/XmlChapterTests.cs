@@ -1,4 +1,5 @@
 using System;
+using System.Data;
 using System.IO;
 using System.Text.RegularExpressions;
 using System.Xml;
@@ -60,9 +61,11 @@ namespace SiteTests
         }
 
         [Theory]
-        [InlineData("Listing1.6.aspx", "Prod<br />Connection String: server=prod-db.example.test;database=Northwind;user id=web")]
-        [InlineData("Listing1.7.aspx", "server=prod-db.example.test;database=Northwind;user id=web<br />SMTP Server: smtp.example.test<br />Proxy Server: proxy.example.test")]
-        public void TheButtonShowsTheServerSettingsForTheVisitorsHost(string page, string shown)
+        [InlineData("Listing1.6.aspx", "localhost", "Prod<br />Connection String: server=prod-db.example.test;database=Northwind;user id=web")]
+        [InlineData("Listing1.6.aspx", "dev.example.test", "Dev<br />Connection String: server=dev-db.example.test;database=Northwind;user id=dev")]
+        [InlineData("Listing1.7.aspx", "localhost", "server=prod-db.example.test;database=Northwind;user id=web<br />SMTP Server: smtp.example.test<br />Proxy Server: proxy.example.test")]
+        [InlineData("Listing1.7.aspx", "dev.example.test", "server=dev-db.example.test;database=Northwind;user id=dev<br />SMTP Server: smtp.example.test<br />Proxy Server: proxy.example.test")]
+        public void TheButtonShowsTheSettingsOfTheServerTheRequestIsFor(string page, string host, string shown)
         {
             // Both readers cache the configuration; each must find its own object after the other ran.
             foreach (string first in new[] { "Listing1.6.aspx", "Listing1.7.aspx", page })
@@ -72,7 +75,8 @@ namespace SiteTests
                 browser.PostBack("", "btnSubmit", "Read the configuration");
                 Assert.Contains("<span id=\"lblOutput\">", browser.Html);
             }
-            var reader = new Browser();
+            // The visitor is this machine in every case; only the server the request names differs.
+            var reader = new Browser { Host = host };
             reader.Get("XMLChapterVB/" + page);
             reader.PostBack("", "btnSubmit", "Read the configuration");
             Assert.Contains("<span id=\"lblOutput\">" + shown + "</span>", reader.Html);
@@ -104,8 +108,8 @@ namespace SiteTests
             browser.Get("XMLChapterVB/Listing6.aspx");
             Assert.Contains("<form method=\"post\" action=\"Listing6.aspx\">", browser.Html);
             Assert.Contains("<label>E-mail: <input type=\"text\" name=\"email\"></label>", browser.Html);
-            browser.PostBack("", "firstName", "<b>Ann</b>", "email", "ann@example.test");
-            Assert.Contains("firstName=&lt;b&gt;Ann&lt;/b&gt;<br />", browser.Html);
+            browser.PostBack("", "firstName", "Ann & Bob", "email", "ann@example.test");
+            Assert.Contains("firstName=Ann &amp; Bob<br />", browser.Html);
             Assert.Contains("email=ann@example.test<br />", browser.Html);
         }
 
@@ -116,6 +120,23 @@ namespace SiteTests
                 "The Quiet Harbour<br />Ada Marlow<br />$8.99<br /><i>Other Books:</i> <br />Winter Lights<br /><p />",
                 "Winter Lights<br />Ada Marlow<br />$11.50<br /><i>Other Books:</i> <br />The Quiet Harbour<br /><p />",
                 "Markup for Everyone<br />Tom Reyes<br />Lena Ortiz<br />$29.95<br /><i>Other Books:</i> <br />None<p />");
+        }
+
+        [Fact]
+        public void TheCdataVersionHoldsTheSameRowsAsGetXml()
+        {
+            var ds = new XMLChapterVB.CDataSet();
+            DataTable page = ds.Tables.Add("page");
+            page.Columns.Add("note");
+            page.Columns.Add("title");
+            page.Rows.Add("", "One & two");
+            page.Rows.Add("b", "Three");
+            string cdata = ds.GetXml(new[] { "title" });
+            Assert.Contains("<![CDATA[One & two]]>", cdata);
+
+            DataSet back = ds.Clone();
+            back.ReadXml(new StringReader(cdata));
+            Assert.Equal(ds.GetXml(), back.GetXml());
         }
 
         [Fact]
@@ -139,18 +160,59 @@ namespace SiteTests
             return new XMLChapterCS.XmlValidator().Validate(new StringReader(xml), schemas, null, logError, logFile);
         }
 
-        [Fact]
-        public void TheValidatorPassesAValidDocumentAndReportsEachFault()
+        // 005's validator or 011's (vb), on a document given as text; gives its status and messages.
+        private static Tuple<bool, string> Validate(bool vb, string xml, XmlSchemaCollection schemas, string[] dtdInfo)
         {
-            var valid = Validate("<order><qty>1</qty><qty>2</qty></order>", false, null);
-            Assert.True(valid.Status);
-            Assert.Equal("", valid.ErrorMessages);
+            if (vb)
+            {
+                var status = new XMLChapterVB.XmlValidator().Validate(new StringReader(xml), schemas, dtdInfo, false, null);
+                return Tuple.Create(status.Status, status.ErrorMessages);
+            }
+            var cs = new XMLChapterCS.XmlValidator().Validate(new StringReader(xml), schemas, dtdInfo, false, null);
+            return Tuple.Create(cs.Status, cs.ErrorMessages);
+        }
 
-            var invalid = Validate("<order>\n<qty>one</qty>\n<qty>two</qty>\n</order>", false, null);
-            Assert.False(invalid.Status);
-            Assert.Equal(2, Regex.Matches(invalid.ErrorMessages, @" Line: \d+ Column:\d+").Count);
-            Assert.Contains(" Line: 2 Column:", invalid.ErrorMessages);
-            Assert.Contains(" Line: 3 Column:", invalid.ErrorMessages);
+        [Theory]
+        [InlineData(false)]
+        [InlineData(true)]
+        public void TheValidatorPassesAValidDocumentAndReportsEachFault(bool vb)
+        {
+            var schemas = new XmlSchemaCollection();
+            schemas.Add(null, new XmlTextReader(new StringReader(Schema)));
+            var valid = Validate(vb, "<order><qty>1</qty><qty>2</qty></order>", schemas, null);
+            Assert.True(valid.Item1);
+            Assert.Equal("", valid.Item2);
+
+            var invalid = Validate(vb, "<order>\n<qty>one</qty>\n<qty>two</qty>\n</order>", schemas, null);
+            Assert.False(invalid.Item1);
+            Assert.Equal(2, Regex.Matches(invalid.Item2, @" Line: \d+ Column:\d+").Count);
+            Assert.Contains(" Line: 2 Column:", invalid.Item2);
+            Assert.Contains(" Line: 3 Column:", invalid.Item2);
+        }
+
+        [Theory]
+        [InlineData(false)]
+        [InlineData(true)]
+        public void TheValidatorReadsTheDtdItIsGiven(bool vb)
+        {
+            string dtd = Path.GetTempFileName();
+            try
+            {
+                File.WriteAllText(dtd, "<!ELEMENT order (qty+)>\n<!ELEMENT qty (#PCDATA)>\n");
+                var dtdInfo = new[] { "order", dtd };
+                var valid = Validate(vb, "<order><qty>1</qty><qty>2</qty></order>", null, dtdInfo);
+                Assert.True(valid.Item1);
+                Assert.Equal("", valid.Item2);
+
+                var invalid = Validate(vb, "<order><qty>1</qty><note /></order>", null, dtdInfo);
+                Assert.False(invalid.Item1);
+                Assert.Contains("'order' has invalid child element 'note'", invalid.Item2);
+                Assert.DoesNotContain("'order' element is not declared", invalid.Item2);
+            }
+            finally
+            {
+                File.Delete(dtd);
+            }
         }
 
         [Fact]

@@ -84,18 +84,10 @@ namespace SAMS.PageTemplates
     /// <summary>Lays the controls placed inside it into the page region of a site template.</summary>
     public class MasterPageControl : Control
     {
-        private string templateFile = Template.DefaultFile;
-
-        public string TemplateFile
-        {
-            get { return templateFile; }
-            set { templateFile = value; }
-        }
-
         protected override void OnInit(EventArgs e)
         {
             base.OnInit(e);
-            Control template = Page.LoadControl(TemplateFile);
+            Control template = Page.LoadControl(Template.DefaultFile);
             Template.MoveControls(this, template.FindControl(Template.PageRegion));
             Controls.Add(template);
         }
@@ -107,37 +99,15 @@ namespace SAMS.PageTemplates
     /// </summary>
     public class MasterPageControlDynamic : Control
     {
-        private string headerFile = "~/HeaderTemplate.ascx";
-        private string menuFile = "~/MenuTemplate.ascx";
-        private string footerFile = "~/FooterTemplate.ascx";
-
-        public string HeaderFile
-        {
-            get { return headerFile; }
-            set { headerFile = value; }
-        }
-
-        public string MenuFile
-        {
-            get { return menuFile; }
-            set { menuFile = value; }
-        }
-
-        public string FooterFile
-        {
-            get { return footerFile; }
-            set { footerFile = value; }
-        }
-
         protected override void OnInit(EventArgs e)
         {
             base.OnInit(e);
             var layout = new Table();
             TableCell page = new TableCell();
             Template.MoveControls(this, page);
-            layout.Rows.Add(Row(Cell(Page.LoadControl(HeaderFile), 2)));
-            layout.Rows.Add(Row(Cell(Page.LoadControl(MenuFile), 1), page));
-            layout.Rows.Add(Row(Cell(Page.LoadControl(FooterFile), 2)));
+            layout.Rows.Add(Row(Cell(Page.LoadControl("~/HeaderTemplate.ascx"), 2)));
+            layout.Rows.Add(Row(Cell(Page.LoadControl("~/MenuTemplate.ascx"), 1), page));
+            layout.Rows.Add(Row(Cell(Page.LoadControl("~/FooterTemplate.ascx"), 2)));
             Controls.Add(layout);
         }
 

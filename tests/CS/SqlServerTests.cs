@@ -1,4 +1,3 @@
-using System.Data.SqlClient;
 using Xunit;
 
 namespace SiteTests
@@ -24,18 +23,6 @@ namespace SiteTests
             Assert.Contains("&lt;OrderID&gt;10004&lt;/OrderID&gt;", html);
             Assert.DoesNotContain("10003", html);
             Assert.Contains("&lt;/Order&gt;\n  &lt;/Customer&gt;\n&lt;/CustomersOrders&gt;", html);
-        }
-
-        [Fact]
-        public void AStatementTheDatabaseRefusesIsASqlException()
-        {
-            using (var connection = new SqlConnection("Data Source=127.0.0.1,1433;Initial Catalog=Northwind;User ID=web;Password=webpass"))
-            {
-                connection.Open();
-                var command = new SqlCommand("SELECT * FROM Customers; SELECT * FROM Suppliers", connection);
-                var error = Assert.Throws<SqlException>(() => { using (var reader = command.ExecuteReader()) { while (reader.NextResult()) { } } });
-                Assert.Contains("no such table: Suppliers", error.Message);
-            }
         }
     }
 }

@@ -76,6 +76,11 @@ Public Class BranorixTests
                 Assert.Equal("image/png", response.Content.Headers.ContentType.MediaType)
                 Dim png = response.Content.ReadAsByteArrayAsync().Result
                 Assert.Equal({137, 80, 78, 71}, png.Take(4).Select(Function(b) CInt(b)).ToArray())
+                ' The mask's underscores ink one row across most of the image.
+                Using bitmap As New Bitmap(New MemoryStream(png))
+                    Dim inked = Enumerable.Range(0, bitmap.Height).Max(Function(y) Enumerable.Range(0, bitmap.Width).Count(Function(x) bitmap.GetPixel(x, y).ToArgb() <> Color.White.ToArgb()))
+                    Assert.True(inked > bitmap.Width \ 2, $"no row of underscores in the {bitmap.Width}x{bitmap.Height} image")
+                End Using
             End Using
         End Using
     End Sub

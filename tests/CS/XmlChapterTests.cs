@@ -153,11 +153,16 @@ namespace SiteTests
             "<xs:schema xmlns:xs='http://www.w3.org/2001/XMLSchema'><xs:element name='order'><xs:complexType><xs:sequence>" +
             "<xs:element name='qty' type='xs:int' maxOccurs='unbounded' /></xs:sequence></xs:complexType></xs:element></xs:schema>";
 
-        private static XMLChapterCS.XmlValidationStatus Validate(string xml, bool logError, string logFile)
+        private static XmlSchemaCollection Schemas()
         {
             var schemas = new XmlSchemaCollection();
             schemas.Add(null, new XmlTextReader(new StringReader(Schema)));
-            return new XMLChapterCS.XmlValidator().Validate(new StringReader(xml), schemas, null, logError, logFile);
+            return schemas;
+        }
+
+        private static XMLChapterCS.XmlValidationStatus Validate(string xml, bool logError, string logFile)
+        {
+            return new XMLChapterCS.XmlValidator().Validate(new StringReader(xml), Schemas(), null, logError, logFile);
         }
 
         // 005's validator or 011's (vb), on a document given as text; gives its status and messages.
@@ -177,13 +182,11 @@ namespace SiteTests
         [InlineData(true)]
         public void TheValidatorPassesAValidDocumentAndReportsEachFault(bool vb)
         {
-            var schemas = new XmlSchemaCollection();
-            schemas.Add(null, new XmlTextReader(new StringReader(Schema)));
-            var valid = Validate(vb, "<order><qty>1</qty><qty>2</qty></order>", schemas, null);
+            var valid = Validate(vb, "<order><qty>1</qty><qty>2</qty></order>", Schemas(), null);
             Assert.True(valid.Item1);
             Assert.Equal("", valid.Item2);
 
-            var invalid = Validate(vb, "<order>\n<qty>one</qty>\n<qty>two</qty>\n</order>", schemas, null);
+            var invalid = Validate(vb, "<order>\n<qty>one</qty>\n<qty>two</qty>\n</order>", Schemas(), null);
             Assert.False(invalid.Item1);
             Assert.Equal(2, Regex.Matches(invalid.Item2, @" Line: \d+ Column:\d+").Count);
             Assert.Contains(" Line: 2 Column:", invalid.Item2);

@@ -59,10 +59,10 @@ Public Class MaskEdit
         ' add the background image
         str = "font-family:" & _font & _
         ";font-size:" & _fontsize & "pt" & _
-        ";background-image:url(mask-image.aspx?mask=" & maskstr & _
+        ";background-image:url(""mask-image.aspx?mask=" & maskstr & _
         "&font=" & Context.Server.UrlEncode(_font) & _
         "&size=" & _fontsize.ToString & _
-        "&cols=" & Columns.ToString & ")"
+        "&cols=" & Columns.ToString & """)"
         writer.AddAttribute(HtmlTextWriterAttribute.Style, str)
 
         ' add a tooltip

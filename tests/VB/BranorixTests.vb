@@ -63,7 +63,8 @@ Public Class BranorixTests
         Dim browser As New Browser()
         browser.Get("009_Branorix/Default.aspx")
         Dim image = "mask-image.aspx?mask=(___)+___-____&amp;font=Courier+New&amp;size=10&amp;cols=14"
-        Assert.Contains("font-family:Courier New;font-size:10pt;background-image:url(" & image & ")", browser.Html)
+        ' CSS reads a bracket in an unquoted url(...) as its end, so the address stands in quotes.
+        Assert.Contains("font-family:Courier New;font-size:10pt;background-image:url(&quot;" & image & "&quot;)", browser.Html)
         Assert.Contains("title=""Mask: ([n][n][n]) [n][n][n]-[n][n][n][n]", browser.Html)
         Assert.Contains("[?] = any character""", browser.Html)
         For Each handler In {"onkeydown=""return doKeyDown", "onkeypress=""return doKeyPress", "onkeyup=""return doKeyUp", "onfocus=""return doFocus"}

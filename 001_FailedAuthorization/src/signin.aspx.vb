@@ -5,8 +5,8 @@ Imports System.Text
 
 ''' <summary>
 ''' Signed-in users who were refused a page go to NotAuthorized.aspx. Anyone else is forwarded
-''' to the signin.aspx in the refused page's folder when that file exists. Otherwise this page
-''' renders itself.
+''' to the signin.aspx in the refused page's folder when that file exists and is not this page.
+''' Otherwise this page renders itself.
 ''' </summary>
 Public Class SignIn
     Inherits System.Web.UI.Page
@@ -38,12 +38,12 @@ Public Class SignIn
         End If
 
         Dim returnUrl As String = FormsAuthentication.GetRedirectUrl("", True)
-        ' Strips the last path segment, for example "/app/admin/page.aspx" becomes
-        ' "/app/admin".
+        ' Strips the query and the last path segment, for example "/app/admin/page.aspx?a=1"
+        ' becomes "/app/admin".
         Dim fixup As New Regex("/([^/]*)$")
-        Dim path As String = fixup.Replace(returnUrl, "")
+        Dim path As String = fixup.Replace(returnUrl.Split("?"c)(0), "")
         Dim md As Object = Server.MapPath(path & "/signin.aspx")
-        If File.Exists(CStr(md)) Then
+        If File.Exists(CStr(md)) AndAlso String.Compare(CStr(md), Request.PhysicalPath, True) <> 0 Then
 
             Dim appPath As New StringBuilder()
             appPath.Append(path)

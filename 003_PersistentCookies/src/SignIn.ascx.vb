@@ -94,6 +94,9 @@ Public Class SignIn
                 ' cookie as data.
                 Dim authCookie As New HttpCookie(FormsAuthentication.FormsCookieName, encryptedTicket)
 
+                ' Kept from page script, and sent only over SSL when the forms settings require it.
+                authCookie.HttpOnly = True
+                authCookie.Secure = FormsAuthentication.RequireSSL
 
                 ' Set the cookie to expire in 7 days.
                 authCookie.Expires = Date.Now.AddDays(7)

@@ -1,10 +1,12 @@
 <%@ Page %>
 <%@ Register TagPrefix="bx" Namespace="Branorix" Assembly="Branorix" %>
+<%@ Register TagPrefix="uc" TagName="Box" Src="Box.ascx" %>
 <html>
 <head><title>GACSpinBox</title></head>
 <body>
   <form id="Form1" runat="server">
     <bx:GACSpinBox id="Spin1" runat="server" Caption="Quantity: " MinimumValue="0" MaximumValue="10" Increment="3" />
+    <uc:Box id="Box1" runat="server" />
     <asp:Button id="Submit" runat="server" Text="Submit" />
   </form>
 </body>

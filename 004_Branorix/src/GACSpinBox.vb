@@ -44,8 +44,8 @@ Public Class GACSpinBox
 
   Public Overridable Function LoadPostData(ByVal key As String, ByVal vals As System.Collections.Specialized.NameValueCollection) As Boolean Implements IPostBackDataHandler.LoadPostData
 
-    ' This key must match the ID given to the text box in CreateChildControls, which is UniqueID
-    ' & "_textbox".
+    ' This key must match the name the text box posts under. CreateChildControls names it
+    ' ID & "_textbox" in this control's naming container, so it posts as UniqueID & "_textbox".
     Dim sPostBackValue As String = vals.Item(key + "_textbox")
     Context.Trace.Write("LoadPostData:" & key, "Loaded postback value '" & sPostBackValue & "' from Request")
 
@@ -85,8 +85,6 @@ Public Class GACSpinBox
       Return True
     End If
 
-    ' When neither arrow was pressed and the text is unchanged, the end of the function is
-    ' reached, which returns False in Visual Basic, so no event is raised.
     If vals.Item(key + "_imagedown.x") <> "" Then
       Try
         _text = CStr(Integer.Parse(sSavedValue) - _increment)
@@ -97,6 +95,10 @@ Public Class GACSpinBox
       Return True
     End If
 
+    ' Neither arrow was pressed and the text is unchanged, so the saved value stays and no
+    ' event is raised.
+    _text = sSavedValue
+    Return False
   End Function
 
   Public Overridable Sub RaisePostDataChangedEvent() Implements IPostBackDataHandler.RaisePostDataChangedEvent
@@ -230,11 +232,12 @@ Public Class GACSpinBox
 
   Public Property Value() As Integer
     Get
-      ' If _text does not parse, the empty Catch falls through and the property returns 0.
+      ' If _text does not parse, the property returns MinimumValue, as SetMaxMinValues sets it.
       Try
         Dim i As Integer = Integer.Parse(_text)
         Return i
       Catch
+        Return _minvalue
       End Try
     End Get
     Set(ByVal Value As Integer)
@@ -346,14 +349,14 @@ Public Class GACSpinBox
 
     oTextBox = New TextBox
     With oTextBox
-      .ID = sCID & "textbox"
+      .ID = ID & "_textbox"
       If _cssclass <> "" Then .CssClass = _cssclass
       .Columns = _columns
       .Style("top") = "0"
       .Style("left") = "0"
-      ' With 3 columns the width is "30". The arrows below use the same value as their left
+      ' With 3 columns the width is "30px". The arrows below use the same value as their left
       ' offset, so they sit just right of the box.
-      .Style("width") = (_columns * 10).ToString
+      .Style("width") = (_columns * 10).ToString & "px"
       .Style("text-align") = "right"
       .Text = _text
     End With
@@ -361,7 +364,7 @@ Public Class GACSpinBox
 
     oImageUp = New ImageButton
     With oImageUp
-      .ID = sCID & "imageup"
+      .ID = ID & "_imageup"
       .Style("position") = "absolute"
       .Style("top") = "0"
       .Style("left") = oTextBox.Style("width")
@@ -377,11 +380,11 @@ Public Class GACSpinBox
 
     oImageDown = New ImageButton
     With oImageDown
-      .ID = sCID & "imagedown"
+      .ID = ID & "_imagedown"
       .Style("position") = "absolute"
-      ' The down arrow starts at 10, which is the height of the up arrow, so the two stack with
+      ' The down arrow starts at 10px, which is the height of the up arrow, so the two stack with
       ' no gap.
-      .Style("top") = "10"
+      .Style("top") = "10px"
       .Style("left") = oTextBox.Style("width")
       .Width = New Unit(16)
       .Height = New Unit(10)
@@ -436,10 +439,10 @@ Public Class GACSpinBox
     oTextBox = New TextBox
     oCell.Controls.Add(oTextBox)
     With oTextBox
-      .ID = sCID & "textbox"
+      .ID = ID & "_textbox"
       If _cssclass <> "" Then .CssClass = _cssclass
       .Columns = _columns
-      .Style("width") = (_columns * 10).ToString
+      .Style("width") = (_columns * 10).ToString & "px"
       .Style("text-align") = "right"
       .Text = _text
     End With
@@ -455,7 +458,7 @@ Public Class GACSpinBox
 
     oImageUp = New ImageButton
     With oImageUp
-      .ID = sCID & "imageup"
+      .ID = ID & "_imageup"
       .Width = New Unit(16)
       .Height = New Unit(10)
       .ImageUrl = "~/images/spin-up.gif"
@@ -470,7 +473,7 @@ Public Class GACSpinBox
 
     oImageDown = New ImageButton
     With oImageDown
-      .ID = sCID & "imagedown"
+      .ID = ID & "_imagedown"
       .Width = New Unit(16)
       .Height = New Unit(10)
       .ImageUrl = "~/images/spin-down.gif"
@@ -489,9 +492,9 @@ Public Class GACSpinBox
     Dim sAutoPostback As String = "false"
     If _autopostback Then sAutoPostback = "true"
 
-    ' All four handlers get the same argument list. For UniqueID "Spin1" with the defaults this
-    ' is 'Spin1_textbox', 0, 99, 1, false.
-    Dim sParams As String = "'" + sCID + "textbox', " + _minvalue.ToString + ", " + _maxvalue.ToString + ", " + _increment.ToString + ", " + sAutoPostback
+    ' All four handlers get the same argument list. For ID "Spin1" with the defaults this is
+    ' 'Spin1_textbox', 0, 99, 1, false.
+    Dim sParams As String = "'" + oTextBox.ClientID + "', " + _minvalue.ToString + ", " + _maxvalue.ToString + ", " + _increment.ToString + ", " + sAutoPostback
 
     Dim script As String
     ' The include is registered under one key, so several spin boxes on a page share a single

@@ -43,7 +43,7 @@ namespace XMLChapterCS
 					throw new ApplicationException("Invalid XML data source passed.");
         
 				// If a DTD will be used to validate the XML.
-				if(dtdInfo!=null && dtdInfo.Length > 0) 
+				if(dtdInfo!=null && dtdInfo.Length > 1) 
 				{
 					// Create the parser context using the base URI, the associated 
 					// DTD URI and the public identifier of the DTD.
@@ -87,14 +87,17 @@ namespace XMLChapterCS
 				while (vReader.Read()) {}
       
 			} //end try
-			catch // //Since we are throwing the errors, we may as well catch them.
+			catch (Exception e) // //Since we are throwing the errors, we may as well catch them.
 			{
 				_valid = false;
+				_validationErrors += e.Message + "\n\n";
 			} //end catch
-			finally  // //Always release the reader.
+			finally  // //Always release the readers; the DTD's validating reader does not own the text reader.
 			{
 				if (vReader != null)
 					vReader.Close();
+				if (xmlReader != null)
+					xmlReader.Close();
 			} //end finally block
      
 			return new XmlValidationStatus()

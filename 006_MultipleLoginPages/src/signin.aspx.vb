@@ -37,14 +37,15 @@ Public Class signin
         ' Matches the last slash and everything after it, which is the page name.
         Dim regex As Regex = New Regex("/([^/]*)$")
 
-        ' For example, "/app/admin/report.aspx" becomes "/app/admin"; a bare name with no slash
-        ' stays unchanged.
-        Dim loginUrl As String = regex.Replace(redirectUrl, "")
+        ' For example, "/app/admin/report.aspx?a=1" becomes "/app/admin"; a bare name with no
+        ' slash loses only its query.
+        Dim loginUrl As String = regex.Replace(redirectUrl.Split("?"c)(0), "")
 
         ' Check if the requested page's directory has its own login page
         Dim appPath As String = Server.MapPath(loginUrl + "/signin.aspx")
-        ' Without a login page in that directory, this page shows its own form.
-        If File.Exists(appPath) Then
+        ' Without a login page in that directory, or when that page is this one, this page shows
+        ' its own form.
+        If File.Exists(appPath) AndAlso String.Compare(appPath, Request.PhysicalPath, True) <> 0 Then
 
             ' Redirect to our protected login page.
             Dim login As StringBuilder = New StringBuilder()

@@ -11,7 +11,7 @@ namespace CookielessAuthentication
     {
     }
 
-    protected void RenderControl(HtmlTextWriter writer)
+    public override void RenderControl(HtmlTextWriter writer)
     {
       writer.Write("test");
       base.RenderControl(writer);

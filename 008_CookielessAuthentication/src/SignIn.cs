@@ -278,9 +278,9 @@ namespace CookielessAuthentication
           {
             rewrittenQsStringBuilder.Append("&");
           }
-          rewrittenQsStringBuilder.Append(key);
+          rewrittenQsStringBuilder.Append(HttpUtility.UrlEncode(key));
           rewrittenQsStringBuilder.Append("=");
-          rewrittenQsStringBuilder.Append(Request.QueryString[key]);
+          rewrittenQsStringBuilder.Append(HttpUtility.UrlEncode(Request.QueryString[key]));
         }
       }
 

@@ -9,9 +9,12 @@ Public Class _default
     Protected WithEvents SignedInUsersList As System.Web.UI.WebControls.BulletedList
 
     Private Sub Page_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+        ' The lock keeps sign-ins and sign-outs from changing the table while it is listed.
+        Application.Lock()
         AnonymousUsersLabel.Text = CStr(Application("AnonymousUsers"))
         SignedInUsersList.DataSource = CType(Application("SignedInUsers"), System.Collections.Hashtable).Values
         SignedInUsersList.DataBind()
+        Application.UnLock()
     End Sub
 
 

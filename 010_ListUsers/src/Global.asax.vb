@@ -48,7 +48,9 @@ Public Class [Global]
 
         ' 1. we know that there's exactly 1 new user that hit the site
         ' 2. they are NOT authenticated, so we increment our AnonymousUsers counter by 1
+        Application.Lock()
         Application("AnonymousUsers") = CType(Application("AnonymousUsers"), Integer) + 1
+        Application.UnLock()
 
     End Sub
 
@@ -74,6 +76,7 @@ Public Class [Global]
         ' handle the logout elsewhere.  If the user is anonymous, then this user's session just expired
         ' and we need to decerment our AnonymousUsers counter by 1
 
+        Application.Lock()
         Dim SignedInUsers As Hashtable = CType(Application("SignedInUsers"), Hashtable)
 
         ' first check to see if it's a logged in user...if it is, then we just return. If not,
@@ -83,11 +86,13 @@ Public Class [Global]
             ' Removing the entry ends the signed-in count for this session without touching
             ' AnonymousUsers. That count was already lowered at sign-in.
             SignedInUsers.Remove(Session.SessionID)
+            Application.UnLock()
             Return
         End If
 
         ' it's not a signed in user, so it must be an anonymous user...decrement the counter
         Application("AnonymousUsers") = CType(Application("AnonymousUsers"), Integer) - 1
+        Application.UnLock()
 
     End Sub
 

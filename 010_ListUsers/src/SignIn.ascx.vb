@@ -74,14 +74,17 @@ Public Class SignIn
         If IsValid Then
             If FormsAuthentication.Authenticate(UsernameTextBox.Text, PasswordTextBox.Text) Then
 
+                Application.Lock()
                 Dim SignedInUsers As Hashtable = CType(Application("SignedInUsers"), Hashtable)
 
-                ' Hashtable.Add throws if this session ID is already a key.
-                SignedInUsers.Add(Session.SessionID, UsernameTextBox.Text)
-
                 ' Moves this session between counts. With 3 anonymous sessions and an empty table,
-                ' signing in leaves 2 anonymous and 1 entry.
-                Application("AnonymousUsers") = CType(Application("AnonymousUsers"), Integer) - 1
+                ' signing in leaves 2 anonymous and 1 entry. A session that signs in again (from a
+                ' second window) is already an entry: only its name changes.
+                If Not SignedInUsers.Contains(Session.SessionID) Then
+                    Application("AnonymousUsers") = CType(Application("AnonymousUsers"), Integer) - 1
+                End If
+                SignedInUsers(Session.SessionID) = UsernameTextBox.Text
+                Application.UnLock()
 
                 FormsAuthentication.SetAuthCookie(UsernameTextBox.Text, False)
                 ' The redirect makes the next request carry the new cookie, so Page_Load shows the
@@ -92,12 +95,14 @@ Public Class SignIn
     End Sub
 
     Private Sub SignOutButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SignOutButton.Click
+        Application.Lock()
         Dim SignedInUsers As Hashtable = CType(Application("SignedInUsers"), Hashtable)
         ' Only sessions recorded as signed in give their count back to AnonymousUsers.
         If SignedInUsers.Contains(Session.SessionID) Then
             SignedInUsers.Remove(Session.SessionID)
             Application("AnonymousUsers") = CType(Application("AnonymousUsers"), Integer) + 1
         End If
+        Application.UnLock()
         FormsAuthentication.SignOut()
         Response.Redirect(Request.Url.PathAndQuery)
     End Sub

@@ -54,10 +54,9 @@ namespace XMLChapterVB
 
 			//For robust code, this should be capped with an If statement to ensure
 			//that the iterator object is not NULL.
-			if (iterator != null)
+			//Move to the first node; a query that matches no node gives null.
+			if (iterator != null && iterator.MoveNext())
 			{
-				//Move to the first node
-				iterator.MoveNext();
 				return iterator.Current.Value;
 			}
 			else
@@ -156,10 +155,10 @@ namespace XMLChapterVB
 					//Set the return value
 					retDoc = xpathDoc;
 				}
-				catch (Exception)
+				catch (Exception e)
 				{
-					// if something goes wrong, return a null value
-					return null;
+					// if something goes wrong, say so; callers read the document without a check
+					throw new ApplicationException("Unable to find config file.", e);
 				}
 
 			}

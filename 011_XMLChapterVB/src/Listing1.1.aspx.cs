@@ -131,11 +131,11 @@ namespace XMLChapterVB
 
 					//populate the headline and date to a table
 					sb.Append("<tr><td><a href=\"");
-					sb.Append(strUrl);
+					sb.Append(HttpUtility.HtmlAttributeEncode(strUrl));
 					sb.Append("\">");
-					sb.Append(strHeadline);
+					sb.Append(Server.HtmlEncode(strHeadline));
 					sb.Append("</a></td><td>");
-					sb.Append(strDate);
+					sb.Append(Server.HtmlEncode(strDate));
 					sb.Append("</td></tr>");
 
 				}//end while loop

@@ -77,7 +77,7 @@ namespace XMLChapterVB
 				foreach(XmlNode node in nodes)
 				{
 					DateTime dt;
-					dt = DateTime.Parse(node.InnerText);
+					dt = DateTime.Parse(node.InnerText, System.Globalization.CultureInfo.InvariantCulture);
 					node.InnerText = XmlConvert.ToString(dt);
 				}
 

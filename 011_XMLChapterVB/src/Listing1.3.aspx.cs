@@ -99,7 +99,7 @@ namespace XMLChapterVB
 				// Next loop through each matching node in the XML and
 				// add it to the output label.
 				while (iterator.MoveNext())
-					lblOutput.Text += iterator.Current.Value + "<br />";
+					lblOutput.Text += Server.HtmlEncode(iterator.Current.Value) + "<br />";
 
 
 			}

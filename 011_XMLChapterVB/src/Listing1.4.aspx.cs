@@ -114,7 +114,7 @@ namespace XMLChapterVB
 				// Next loop through each matching node in the XML and
 				// add it to the output label.
 				while (iterator.MoveNext())
-					lblLocalNS.Text += iterator.Current.Value + "<br />";
+					lblLocalNS.Text += Server.HtmlEncode(iterator.Current.Value) + "<br />";
 
 
 				// ***Look what happens if we don't query by namespace***
@@ -133,7 +133,7 @@ namespace XMLChapterVB
 				iterator2 = nav.Select(expr);
 
 				while (iterator2.MoveNext())
-					lblNoNamespace.Text += iterator2.Current.Value + "<br />";
+					lblNoNamespace.Text += Server.HtmlEncode(iterator2.Current.Value) + "<br />";
 
 			}
 

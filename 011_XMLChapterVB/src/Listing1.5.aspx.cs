@@ -107,7 +107,7 @@ namespace XMLChapterVB
 				// add it to the output label.
 				foreach (XmlNode node in nodes)
 				{
-					lblLocalNS.Text += node.InnerText + "<br />";
+					lblLocalNS.Text += Server.HtmlEncode(node.InnerText) + "<br />";
 				}
 
 
@@ -126,7 +126,7 @@ namespace XMLChapterVB
 
 				foreach (XmlNode node in nodes2)
 				{
-					lblNoNamespace.Text += node.InnerText + "<br />";
+					lblNoNamespace.Text += Server.HtmlEncode(node.InnerText) + "<br />";
 				}
 
 			}

@@ -94,7 +94,11 @@ namespace XMLChapterVB
 				//returns the ServerType enumeration value.
 				lblOutput.Text = ConfigReader.GetServerType(server).ToString();
 
-				lblOutput.Text += "<br />Connection String: " + connString;
+				//Show the connection string without its password.
+				System.Data.Common.DbConnectionStringBuilder shown = new System.Data.Common.DbConnectionStringBuilder() { ConnectionString = connString };
+				shown.Remove("password");
+				shown.Remove("pwd");
+				lblOutput.Text += "<br />Connection String: " + shown.ConnectionString;
 			}
 
 		#endregion

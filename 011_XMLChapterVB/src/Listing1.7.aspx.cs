@@ -93,7 +93,11 @@ namespace XMLChapterVB
 			//Given the server that the user is running on, look up the connection string.
 			connString = ConfigFileReader.GetConnectionString(Request.Url.Host);
 
-			lblOutput.Text = connString + "<br />";
+			//Show the connection string without its password.
+			System.Data.Common.DbConnectionStringBuilder shown = new System.Data.Common.DbConnectionStringBuilder() { ConnectionString = connString };
+			shown.Remove("password");
+			shown.Remove("pwd");
+			lblOutput.Text = shown.ConnectionString + "<br />";
 			lblOutput.Text += "SMTP Server: " + config.SmtpServer.Name + "<br />";
 			lblOutput.Text += "Proxy Server: " + config.ProxyServer.Name;
 		}

@@ -90,9 +90,9 @@ namespace XMLChapterVB
                 string strURL = iter.Current.Value;
 
                 sbOutput.Append("<tr><td><a href=\"");
-                sbOutput.Append(strURL);
+                sbOutput.Append(HttpUtility.HtmlAttributeEncode(strURL));
                 sbOutput.Append("\">");
-                sbOutput.Append(strHeadline);
+                sbOutput.Append(Server.HtmlEncode(strHeadline));
                 sbOutput.Append("</a></td></tr>");
 
             }

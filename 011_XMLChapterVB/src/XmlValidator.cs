@@ -80,6 +80,7 @@ namespace XMLChapterVB
             //assume that the document is valid, our call back function will make _valid false
             //if errors are returned by the .NET XML parser
             this._valid = true;
+            this._validationErrors = "";
             try
             {
                 //if the XML is in a string reader, read it through an XML text reader
@@ -98,7 +99,7 @@ namespace XMLChapterVB
                     throw (new ApplicationException("Invalid XML data source passed."));
                 }
 
-                if (dtdInfo != null)
+                if (dtdInfo != null && dtdInfo.Length > 1)
                 {
                     if (dtdInfo.Length > 0)
                     {
@@ -138,12 +139,15 @@ namespace XMLChapterVB
             catch (Exception oE)
             {
                 this._valid=false;
+                this._validationErrors += oE.Message + "\n" + "\n";
             }
             finally
             {
-                //close the text reader
+                //close the readers; the DTD's validating reader does not own the text reader
                 if(vReader != null)
                     vReader.Close();
+                if(xmlReader != null)
+                    xmlReader.Close();
             }
 
 			// return a new XmlStatus object containing the validation results

@@ -140,9 +140,10 @@ Public Class StandardSpinBox
         Get
             Try
                 ' Assigning to the property name sets the return value; if _text cannot be parsed,
-                ' the getter returns 0.
+                ' the getter returns MinimumValue, as SetMaxMinValues sets it.
                 Value = Integer.Parse(_text)
             Catch
+                Value = _minvalue
             End Try
         End Get
         Set(ByVal Value As Integer)
@@ -205,8 +206,8 @@ Public Class StandardSpinBox
         Dim oldvalue As String = CStr(ViewState(key & "_textbox"))
 
         ' The posted field and the viewstate entry both use the key UniqueID & "_textbox",
-        ' matching the textbox ID and the viewstate key set in CreateChildControls; rename one and
-        ' every postback reads as changed or unchanged.
+        ' matching the textbox's name and the viewstate key set in CreateChildControls; rename one
+        ' and every postback reads as changed or unchanged.
         If newvalue <> oldvalue Then
 
             ' update the current value to our textbox's value
@@ -283,9 +284,10 @@ Public Class StandardSpinBox
 
         ' configure the ID, values
         With oTextBox
-            ' The ID carries the UniqueID prefix because LoadPostData looks up the posted value as
-            ' key & "_textbox"; with the default ID "Spin1" the field is "Spin1_textbox".
-            .ID = unique & "textbox"
+            ' The ID carries the control's ID because LoadPostData looks up the posted value as
+            ' key & "_textbox"; the textbox shares the control's naming container, so with the ID
+            ' "Spin1" the field is "Spin1_textbox", and inside "Box1" it is "Box1$Spin1_textbox".
+            .ID = ID & "_textbox"
 
             ' style information
             If _cssclass <> "" _
@@ -295,8 +297,8 @@ Public Class StandardSpinBox
 
             .Style("top") = "0"
             .Style("left") = "0"
-            ' The width is derived from Columns; the default 3 gives "30".
-            .Style("width") = _columns * 10
+            ' The width is derived from Columns; the default 3 gives "30px".
+            .Style("width") = _columns * 10 & "px"
             .Style("text-align") = "right"
 
             ' default text
@@ -310,7 +312,7 @@ Public Class StandardSpinBox
         ' create and add the child image buttons
         oImageUp = New ImageButton
         With oImageUp
-            .ID = unique & "imageup"
+            .ID = ID & "_imageup"
 
             ' style information
             .Style("position") = "absolute"
@@ -336,13 +338,13 @@ Public Class StandardSpinBox
         ' create and add the child image buttons
         oImageDown = New ImageButton
         With oImageDown
-            .ID = unique & "imagedown"
+            .ID = ID & "_imagedown"
 
             ' style information
             .Style("position") = "absolute"
-            ' The top offset equals the button height of 10, so the down button sits right under
+            ' The top offset equals the button height of 10px, so the down button sits right under
             ' the up button.
-            .Style("top") = "10"
+            .Style("top") = "10px"
             .Style("left") = oTextBox.Style("width")
             .Width = New Unit(16)
             .Height = New Unit(10)
@@ -369,7 +371,7 @@ Public Class StandardSpinBox
         If _autopostback Then ap = "true"
 
         ' standard parameter string
-        Dim s As String = "'" & unique & "textbox', " & _
+        Dim s As String = "'" & oTextBox.ClientID & "', " & _
                           _minvalue.ToString & ", " & _
                           _maxvalue.ToString & ", " & _
                           _increment.ToString & ", " & _

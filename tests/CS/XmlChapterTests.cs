@@ -32,30 +32,46 @@ namespace SiteTests
         [Fact]
         public void HeadlinesSortedAtoZWithTheirLinks()
         {
-            string cs = Page("005_XMLChapterCS/Listing9.aspx");
-            InOrder(cs, "<a href=\"" + Feed + "feeds.htm\">Feeds &amp; readers: why xml won</a>", "Markets close higher",
-                "New XSLT processor released", "<a href=\"" + Feed + "schemas.htm\">XML schemas in practice</a>");
-            InOrder(Page("XMLChapterVB/Listing9.aspx"), "Feeds & readers", "Markets close higher", "New XSLT processor released", "XML schemas in practice");
+            foreach (string page in new[] { "005_XMLChapterCS/Listing9.aspx", "XMLChapterVB/Listing9.aspx" })
+                InOrder(Page(page), "<a href=\"" + Feed + "feeds.htm\">Feeds &amp; readers: why xml won</a>", "Markets close higher",
+                    "New XSLT processor released", "<a href=\"" + Feed + "schemas.htm\">XML schemas in practice</a>");
         }
 
         [Fact]
         public void TheFeedNewestFirstAsLinksAndInAGrid()
         {
             InOrder(Page("XMLChapterVB/Listing1.1.aspx"),
-                "<a href=\"" + Feed + "feeds.htm\">Feeds & readers: why xml won</a></td><td>12/15/26 3:04:05 PM</td>",
+                "<a href=\"" + Feed + "feeds.htm\">Feeds &amp; readers: why xml won</a></td><td>12/15/26 3:04:05 PM</td>",
                 "Markets close higher</a></td><td>12/15/26 8:45:10 AM", "XML schemas in practice", "New XSLT processor released");
             InOrder(Page("XMLChapterVB/Listing1.2.aspx"), "<td>harvest_time</td>", "<td>Feeds & readers: why xml won</td>",
                 "<td>Markets close higher</td>", "<td>XML schemas in practice</td>", "<td>New XSLT processor released</td>");
         }
 
         [Fact]
+        public void FeedDatesSortTheSameUnderADayFirstCulture()
+        {
+            var culture = System.Threading.Thread.CurrentThread.CurrentCulture;
+            System.Threading.Thread.CurrentThread.CurrentCulture = new System.Globalization.CultureInfo("en-GB");
+            try
+            {
+                var newestFirst = new XMLChapterVB.DateComparer();
+                Assert.True(newestFirst.Compare("12/15/26 3:04:05 PM", "12/14/26 9:15:00 AM") < 0);
+                Assert.True(newestFirst.Compare("1/2/26 9:00:00 AM", "2/1/26 9:00:00 AM") > 0);
+            }
+            finally
+            {
+                System.Threading.Thread.CurrentThread.CurrentCulture = culture;
+            }
+        }
+
+        [Fact]
         public void NamespacedQueriesFindTheHeadlinesAndPlainOnesNone()
         {
-            InOrder(Page("XMLChapterVB/Listing1.3.aspx"), "<span id=\"lblOutput\">XML schemas in practice<br />", "Markets close higher<br /></span>");
+            InOrder(Page("XMLChapterVB/Listing1.3.aspx"), "<span id=\"lblOutput\">XML schemas in practice<br />Feeds &amp; readers", "Markets close higher<br /></span>");
             foreach (string page in new[] { "Listing1.4.aspx", "Listing1.5.aspx" })
             {
                 string html = Page("XMLChapterVB/" + page);
-                Assert.Contains("<span id=\"lblLocalNS\">XML schemas in practice<br />Feeds & readers: why xml won<br />", html);
+                Assert.Contains("<span id=\"lblLocalNS\">XML schemas in practice<br />Feeds &amp; readers: why xml won<br />", html);
                 Assert.Contains("<span id=\"lblNoNamespace\"></span>", html);
             }
         }
@@ -80,6 +96,7 @@ namespace SiteTests
             reader.Get("XMLChapterVB/" + page);
             reader.PostBack("", "btnSubmit", "Read the configuration");
             Assert.Contains("<span id=\"lblOutput\">" + shown + "</span>", reader.Html);
+            Assert.DoesNotContain("password", reader.Html);
         }
 
         [Fact]

@@ -5,8 +5,8 @@ Imports System.Text.RegularExpressions
 Public Class BranorixTests
     Private Const IE6 = "Mozilla/4.0 (compatible; MSIE 6.0; Windows NT 5.1)"
 
-    Private Shared Function SpinValue(browser As Browser) As String
-        Return Regex.Match(browser.Html, "<input type=""text"" value=""([^""]*)""[^>]* name=""Spin1_textbox""").Groups(1).Value
+    Private Shared Function SpinValue(browser As Browser, Optional name As String = "Spin1_textbox") As String
+        Return Regex.Match(browser.Html, "<input type=""text"" value=""([^""]*)""[^>]* name=""" & Regex.Escape(name) & """").Groups(1).Value
     End Function
 
     <Fact>
@@ -20,6 +20,9 @@ Public Class BranorixTests
             browser.PostBack("", "Spin1_textbox", SpinValue(browser), "Spin1_imageup.x", "4", "Spin1_imageup.y", "4")
             Assert.Equal(expected, SpinValue(browser))
         Next
+        ' Another control's postback keeps the unchanged value.
+        browser.PostBack("", "Spin1_textbox", "10", "Submit", "Submit")
+        Assert.Equal("10", SpinValue(browser))
         browser.PostBack("", "Spin1_textbox", SpinValue(browser), "Spin1_imagedown.x", "4", "Spin1_imagedown.y", "4")
         Assert.Equal("7", SpinValue(browser))
         For Each expected In {"4", "1", "0", "0"}
@@ -56,6 +59,24 @@ Public Class BranorixTests
         Assert.Contains("onkeydown=""return keyDown(event, &#39;Spin1_textbox&#39;, 0, 10, 3, false)", browser.Html)
         Assert.Contains("position:relative", browser.Html)
         Assert.DoesNotContain("<table", browser.Html)
+        ' Lengths carry their unit, which a page in standards mode needs.
+        Assert.Contains("width:30px;", browser.Html)
+        Assert.Contains("top:10px;left:30px;", browser.Html)
+    End Sub
+
+    <Theory>
+    <InlineData("004_Branorix/Default.aspx", "Box1$Spin1_imageup.x", "4", "3")>
+    <InlineData("014_Branorix/Default.aspx", "Box1$Spin1_textbox", "7", "7")>
+    Public Sub ASpinBoxInsideAUserControlReadsItsOwnFields(page As String, field As String, value As String, shown As String)
+        Dim browser As New Browser(userAgent:=IE6)
+        browser.Get(page)
+        Assert.Equal("0", SpinValue(browser, "Box1$Spin1_textbox"))
+        Assert.Contains("id=""Box1_Spin1_textbox""", browser.Html)
+        Assert.Contains("return checkValue(&#39;Box1_Spin1_textbox&#39;, 0, 10, 3, false)", browser.Html)
+        browser = New Browser()
+        browser.Get(page)
+        browser.PostBack("", "Box1$Spin1_textbox", "0", field, value)
+        Assert.Equal(shown, SpinValue(browser, "Box1$Spin1_textbox"))
     End Sub
 
     <Fact>

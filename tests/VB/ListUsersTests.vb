@@ -35,4 +35,22 @@ Public Class ListUsersTests
         Assert.Equal(before + 1, Anonymous(visitor))
         Assert.Equal(users, SignedIn(visitor))
     End Sub
+
+    <Fact>
+    Public Sub SigningInAgainFromASecondTabCountsTheVisitorOnce()
+        Dim visitor As New Browser()
+        visitor.Get(Page)
+        Dim before = Anonymous(visitor)
+        Dim secondTab = visitor.Html
+
+        visitor.SignIn(Page, "guest", "guestpass")
+        visitor.Html = secondTab
+        visitor.PostBack("SignIn1$SignInButton", "SignIn1$UsernameTextBox", "demouser", "SignIn1$PasswordTextBox", "demopass")
+        Assert.Equal(HttpStatusCode.OK, visitor.Status)
+        Assert.Contains("Signed in as <span id=""SignIn1_UsernameLabel"">demouser</span>", visitor.Html)
+        Assert.Equal(before - 1, Anonymous(visitor))
+        Assert.DoesNotContain("<li>guest</li>", visitor.Html)
+        visitor.SignOut()
+        Assert.Equal(before, Anonymous(visitor))
+    End Sub
 End Class

@@ -21,6 +21,16 @@ Public Class LoginPagesTests
         Assert.Contains(shown, browser.Html)
     End Sub
 
+    <Theory>
+    <InlineData("001_FailedAuthorization", "Please sign in.")>
+    <InlineData("006_MultipleLoginPages", "name=""UsernameTextBox""")>
+    Public Sub ARefusedPageBesideTheRootSignInPageGetsItsForm(part As String, shown As String)
+        Dim browser As New Browser(followRedirects:=False)
+        browser.Get(part & "/signin.aspx?ReturnUrl=%2f" & part & "%2fDefault.aspx")
+        Assert.Equal(HttpStatusCode.OK, browser.Status)
+        Assert.Contains(shown, browser.Html)
+    End Sub
+
     <Fact>
     Public Sub TheFormSignsInAndReturnsToTheRefusedPage()
         Dim browser As New Browser()

@@ -42,6 +42,8 @@ Public Class SignInBoxTests
             Dim cookie = browser.Cookie(name)
             Assert.InRange(cookie.Expires, Date.Now.AddDays(7).AddMinutes(-5), Date.Now.AddDays(7).AddMinutes(5))
         Next
+        ' Page script cannot read the ticket.
+        Assert.True(browser.Cookie(Browser.AuthCookie).HttpOnly)
 
         Dim later As New Browser()
         later.Cookies.Add(browser.Cookie(Browser.AuthCookie))

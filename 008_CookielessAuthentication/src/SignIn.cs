@@ -43,11 +43,7 @@ namespace CookielessAuthentication
       [MethodImpl(MethodImplOptions.Synchronized)]
       set
       {
-        if (this._AnonymousControls != null){
-        }
         this._AnonymousControls = value;
-        if (this._AnonymousControls != null){
-        }
       }
     }
 
@@ -60,11 +56,7 @@ namespace CookielessAuthentication
       [MethodImpl(MethodImplOptions.Synchronized)]
       set
       {
-        if (this._AuthenticatedControls != null){
-        }
         this._AuthenticatedControls = value;
-        if (this._AuthenticatedControls != null){
-        }
       }
     }
 
@@ -98,11 +90,7 @@ namespace CookielessAuthentication
       [MethodImpl(MethodImplOptions.Synchronized)]
       set
       {
-        if (this._UsernameTextBox != null){
-        }
         this._UsernameTextBox = value;
-        if (this._UsernameTextBox != null){
-        }
       }
     }
 
@@ -115,11 +103,7 @@ namespace CookielessAuthentication
       [MethodImpl(MethodImplOptions.Synchronized)]
       set
       {
-        if (this._PasswordTextBox != null){
-        }
         this._PasswordTextBox = value;
-        if (this._PasswordTextBox != null){
-        }
       }
     }
 
@@ -151,11 +135,7 @@ namespace CookielessAuthentication
       [MethodImpl(MethodImplOptions.Synchronized)]
       set
       {
-        if (this._UsernameValidator != null){
-        }
         this._UsernameValidator = value;
-        if (this._UsernameValidator != null){
-        }
       }
     }
 
@@ -168,11 +148,7 @@ namespace CookielessAuthentication
       [MethodImpl(MethodImplOptions.Synchronized)]
       set
       {
-        if (this._PasswordValidator != null){
-        }
         this._PasswordValidator = value;
-        if (this._PasswordValidator != null){
-        }
       }
     }
 
@@ -185,11 +161,7 @@ namespace CookielessAuthentication
       [MethodImpl(MethodImplOptions.Synchronized)]
       set
       {
-        if (this._UsernameLabel != null){
-        }
         this._UsernameLabel = value;
-        if (this._UsernameLabel != null){
-        }
       }
     }
 

@@ -34,11 +34,7 @@ namespace CookielessAuthentication
       [MethodImpl(MethodImplOptions.Synchronized)]
       set
       {
-        if (this._LinkWithTicket1 != null){
-        }
         this._LinkWithTicket1 = value;
-        if (this._LinkWithTicket1 != null){
-        }
       }
     }
 

@@ -38,13 +38,7 @@ namespace XMLChapterVB
 				[System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.Synchronized)]
 				set
 				{
-					if (!(_phNews == null))
-					{
-					}
 					_phNews = value;
-					if (!(_phNews == null))
-					{
-					}
 				}
 			}
 

@@ -38,13 +38,7 @@ namespace XMLChapterVB
 				[System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.Synchronized)]
 				set
 				{
-					if (!(_dgNews == null))
-					{
-					}
 					_dgNews = value;
-					if (!(_dgNews == null))
-					{
-					}
 				}
 			}
 

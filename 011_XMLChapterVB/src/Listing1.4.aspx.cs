@@ -39,13 +39,7 @@ namespace XMLChapterVB
 				[System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.Synchronized)]
 				set
 				{
-					if (!(_lblLocalNS == null))
-					{
-					}
 					_lblLocalNS = value;
-					if (!(_lblLocalNS == null))
-					{
-					}
 				}
 			}
 
@@ -55,13 +49,7 @@ namespace XMLChapterVB
 				[System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.Synchronized)]
 				set
 				{
-					if (!(_lblNoNamespace == null))
-					{
-					}
 					_lblNoNamespace = value;
-					if (!(_lblNoNamespace == null))
-					{
-					}
 				}
 			}
 

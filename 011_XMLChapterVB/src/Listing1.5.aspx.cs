@@ -37,13 +37,7 @@ namespace XMLChapterVB
 				[System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.Synchronized)]
 				set
 				{
-					if (!(_lblLocalNS == null))
-					{
-					}
 					_lblLocalNS = value;
-					if (!(_lblLocalNS == null))
-					{
-					}
 				}
 			}
 
@@ -53,13 +47,7 @@ namespace XMLChapterVB
 				[System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.Synchronized)]
 				set
 				{
-					if (!(_lblNoNamespace == null))
-					{
-					}
 					_lblNoNamespace = value;
-					if (!(_lblNoNamespace == null))
-					{
-					}
 				}
 			}
 

@@ -56,13 +56,7 @@ namespace XMLChapterVB
 				[System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.Synchronized)]
 				set
 				{
-					if (!(_lblOutput == null))
-					{
-					}
 					_lblOutput = value;
-					if (!(_lblOutput == null))
-					{
-					}
 				}
 			}
 

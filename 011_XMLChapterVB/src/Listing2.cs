@@ -38,13 +38,7 @@ namespace XMLChapterVB
             [MethodImpl(MethodImplOptions.Synchronized)]
             set
             {
-                if ((this._lblNews != null))
-                {
-                }
                 this._lblNews = value;
-                if ((this._lblNews != null))
-                {
-                }
             }
         }
         [System.Diagnostics.DebuggerStepThroughAttribute()]

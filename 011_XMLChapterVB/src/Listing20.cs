@@ -34,13 +34,7 @@ namespace XMLChapterVB
             [MethodImpl(MethodImplOptions.Synchronized)]
             set
             {
-                if ((this._txtXml != null))
-                {
-                }
                 this._txtXml = value;
-                if ((this._txtXml != null))
-                {
-                }
             }
         }
         #region  Web Form Designer generated code 

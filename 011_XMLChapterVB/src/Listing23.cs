@@ -36,13 +36,7 @@ namespace XMLChapterVB
             [MethodImpl(MethodImplOptions.Synchronized)]
             set
             {
-                if ((this._txtXml != null))
-                {
-                }
                 this._txtXml = value;
-                if ((this._txtXml != null))
-                {
-                }
             }
         }
 
@@ -56,13 +50,7 @@ namespace XMLChapterVB
             [MethodImpl(MethodImplOptions.Synchronized)]
             set
             {
-                if ((this._txtCdataXml != null))
-                {
-                }
                 this._txtCdataXml = value;
-                if ((this._txtCdataXml != null))
-                {
-                }
             }
         }
         #region  Web Form Designer generated code 

@@ -34,13 +34,7 @@ namespace XMLChapterVB
             [MethodImpl(MethodImplOptions.Synchronized)]
             set
             {
-                if ((this._dlNews != null))
-                {
-                }
                 this._dlNews = value;
-                if ((this._dlNews != null))
-                {
-                }
             }
         }
 
@@ -54,13 +48,7 @@ namespace XMLChapterVB
             [MethodImpl(MethodImplOptions.Synchronized)]
             set
             {
-                if ((this._lblError != null))
-                {
-                }
                 this._lblError = value;
-                if ((this._lblError != null))
-                {
-                }
             }
         }
         [System.Diagnostics.DebuggerStepThroughAttribute()]

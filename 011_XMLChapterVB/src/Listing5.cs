@@ -38,13 +38,7 @@ namespace XMLChapterVB
             [MethodImpl(MethodImplOptions.Synchronized)]
             set
             {
-                if ((this._lblOutput != null))
-                {
-                }
                 this._lblOutput = value;
-                if ((this._lblOutput != null))
-                {
-                }
             }
         }
         [System.Diagnostics.DebuggerStepThroughAttribute()]

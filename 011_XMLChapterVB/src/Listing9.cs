@@ -32,13 +32,7 @@ namespace XMLChapterVB
             [MethodImpl(MethodImplOptions.Synchronized)]
             set
             {
-                if ((this._phNews != null))
-                {
-                }
                 this._phNews = value;
-                if ((this._phNews != null))
-                {
-                }
             }
         }
 

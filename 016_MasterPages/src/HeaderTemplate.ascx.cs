@@ -47,11 +47,7 @@ namespace MasterPages {
 			}
 			[MethodImpl(MethodImplOptions.Synchronized)]
 			set {
-				if (_AdRotator1 != null) {
-				}
 				_AdRotator1 = value;
-				if (_AdRotator1 != null) {
-				}
 			}
 		}
 		protected virtual System.Web.UI.WebControls.Image Image1 {
@@ -60,11 +56,7 @@ namespace MasterPages {
 			}
 			[MethodImpl(MethodImplOptions.Synchronized)]
 			set {
-				if (_Image1 != null) {
-				}
 				_Image1 = value;
-				if (_Image1 != null) {
-				}
 			}
 		}
 		#endregion

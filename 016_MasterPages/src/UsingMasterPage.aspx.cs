@@ -53,11 +53,7 @@ namespace MasterPages {
 			}
 			[MethodImpl(MethodImplOptions.Synchronized)]
 			set {
-				if (_MenuContent != null) {
-				}
 				_MenuContent = value;
-				if (_MenuContent != null) {
-				}
 			}
 		}
 		protected virtual TextBox email {
@@ -66,11 +62,7 @@ namespace MasterPages {
 			}
 			[MethodImpl(MethodImplOptions.Synchronized)]
 			set {
-				if (_email != null) {
-				}
 				_email = value;
-				if (_email != null) {
-				}
 			}
 		}
 		protected virtual Button btnSubscribe {
@@ -79,11 +71,7 @@ namespace MasterPages {
 			}
 			[MethodImpl(MethodImplOptions.Synchronized)]
 			set {
-				if (_btnSubscribe != null) {
-				}
 				_btnSubscribe = value;
-				if (_btnSubscribe != null) {
-				}
 			}
 		}
 		protected virtual SAMS.PageTemplates.Content PageContent {
@@ -92,11 +80,7 @@ namespace MasterPages {
 			}
 			[MethodImpl(MethodImplOptions.Synchronized)]
 			set {
-				if (_PageContent != null) {
-				}
 				_PageContent = value;
-				if (_PageContent != null) {
-				}
 			}
 		}
 		#endregion

@@ -45,11 +45,7 @@ namespace MasterPages {
 		protected virtual TextBox email {
 			[MethodImpl(MethodImplOptions.Synchronized)]
 			set {
-				if (_email != null) {
-				}
 				_email = value;
-				if (_email != null) {
-				}
 			}
 			get {
 				return _email;
@@ -58,11 +54,7 @@ namespace MasterPages {
 		protected virtual Button btnSubscribe {
 			[MethodImpl(MethodImplOptions.Synchronized)]
 			set {
-				if (_btnSubscribe != null) {
-				}
 				_btnSubscribe = value;
-				if (_btnSubscribe != null) {
-				}
 			}
 			get {
 				return _btnSubscribe;
@@ -74,11 +66,7 @@ namespace MasterPages {
 			}
 			[MethodImpl(MethodImplOptions.Synchronized)]
 			set {
-				if (_tctl1 != null) {
-				}
 				_tctl1 = value;
-				if (_tctl1 != null) {
-				}
 			}
 		}
 		protected virtual Table Table1 {
@@ -87,11 +75,7 @@ namespace MasterPages {
 			}
 			[MethodImpl(MethodImplOptions.Synchronized)]
 			set {
-				if (_Table1 != null) {
-				}
 				_Table1 = value;
-				if (_Table1 != null) {
-				}
 			}
 		}
 		#endregion

@@ -48,11 +48,7 @@ namespace MasterPages {
 			}
 			[MethodImpl(MethodImplOptions.Synchronized)]
 			set {
-				if (_tctl3 != null) {
-				}
 				_tctl3 = value;
-				if (_tctl3 != null) {
-				}
 			}
 		}
 		#endregion

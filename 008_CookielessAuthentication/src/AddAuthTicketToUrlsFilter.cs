@@ -79,8 +79,7 @@ namespace CookielessAuthentication
     {
       get
       {
-        long length = 0;
-        return length;
+        return 0;
       }
     }
 
@@ -88,8 +87,7 @@ namespace CookielessAuthentication
     {
       get
       {
-        long position = 0;
-        return position;
+        return 0;
       }
       set
       {
@@ -98,14 +96,12 @@ namespace CookielessAuthentication
 
     public override int Read(byte[] buffer, int offset, int count)
     {
-      int bytesRead = 0;
-      return bytesRead;
+      return 0;
     }
 
     public override long Seek(long offset, SeekOrigin origin)
     {
-      long position = 0;
-      return position;
+      return 0;
     }
 
     public override void SetLength(long value)

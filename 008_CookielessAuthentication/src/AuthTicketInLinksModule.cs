@@ -36,7 +36,6 @@ namespace CookielessAuthentication
 
     private void Application_EndRequest(Object source, EventArgs args)
     {
-      HttpApplication app = (HttpApplication)source;
     }
   }
 }

@@ -23,7 +23,6 @@ namespace XMLChapterVB
 	
 		private string InsertCDATASections(string[] cdataSections)
 		{
-			string retValue;
 			XmlValidatingReader src = null; 
 			StringWriter stringWriter ; 
 			XmlTextWriter xtw = null;
@@ -64,16 +63,14 @@ namespace XMLChapterVB
 			}
 			catch(Exception e)
 			{
-				retValue = e.Message;
-				return retValue;
+				return e.Message;
 			} 
 			finally
 			{
 				src.Close();
 				xtw.Close();
 			}
-			retValue = stringWriter.ToString();
-			return retValue;
+			return stringWriter.ToString();
 		}
 	}
 }

@@ -72,10 +72,10 @@ namespace XMLChapterVB
 				{
 					// Obtain a physical path based on the virtual path 
 					// retrieved in the AppSettings element of the config file.
-					string xmlPath1 = ctx.Server.MapPath(System.Configuration.ConfigurationSettings.AppSettings["ServerConfig"]);
+					string xmlPath = ctx.Server.MapPath(System.Configuration.ConfigurationSettings.AppSettings["ServerConfig"]);
 
 					//Read the server config document.
-					xmlReader = new XmlTextReader (xmlPath1);
+					xmlReader = new XmlTextReader (xmlPath);
 					xmlReader.XmlResolver = null;
 
 					// Serialize the entire ServerConfig.xml file into typed classes.
@@ -85,7 +85,7 @@ namespace XMLChapterVB
 					ServerConfig config = (ServerConfig) ser.Deserialize(xmlReader);
 
 					// to make cache dependency work, you must specify a key file
-					CacheDependency cacheDependency = new CacheDependency (new string[]{xmlPath1});
+					CacheDependency cacheDependency = new CacheDependency (new string[]{xmlPath});
 
 					// Cache the deserialized ServerConfig under a key of its own (ConfigReader caches the XPathDocument)
 					ctx.Cache.Insert ("ServerConfigFile", config, cacheDependency);

@@ -16,16 +16,15 @@ namespace XMLChapterVB
 		{
 				// Convert the arguments passed into this class into date objects; the feed's dates
 				// are month first, whatever the server's culture.
-				DateTime strDate1, strDate2;
-				strDate1 = Convert.ToDateTime(date1, System.Globalization.CultureInfo.InvariantCulture);
-				strDate2 = Convert.ToDateTime(date2, System.Globalization.CultureInfo.InvariantCulture);
+				DateTime dateTime1, dateTime2;
+				dateTime1 = Convert.ToDateTime(date1, System.Globalization.CultureInfo.InvariantCulture);
+				dateTime2 = Convert.ToDateTime(date2, System.Globalization.CultureInfo.InvariantCulture);
 
 				// Compare the two values using the DateTime.Compare method.
-				int intComp = DateTime.Compare(strDate1, strDate2);
+				int intComp = DateTime.Compare(dateTime1, dateTime2);
 
-				//Since this is a decending sort, we must multiple the result by -1
-				int intFinal = intComp * -1; 
-				return intFinal;
+				//Since this is a descending sort, we must multiply the result by -1
+				return intComp * -1;
 		}
 	}
 }

@@ -80,11 +80,11 @@ namespace XMLChapterVB
             myValidator = new XmlValidator();
 
             vs = myValidator.Validate(sXML, schemaCol, null, false, logFile);
-            if ((vs.Status == true))
-                lblOutput.Text = ("<b>Validation was SUCCESSFUL!</b>");
+            if (vs.Status)
+                lblOutput.Text = "<b>Validation was SUCCESSFUL!</b>";
             else
             {
-                lblOutput.Text = ("<b>Validation failed!</b><p />");
+                lblOutput.Text = "<b>Validation failed!</b><p />";
                 lblOutput.Text += vs.ErrorMessages;
             }
         }

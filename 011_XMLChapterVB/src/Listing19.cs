@@ -64,7 +64,7 @@ namespace XMLChapterVB
 
         private void Page_Load(object sender, System.EventArgs e)
         {
-			string sConnection = ((string)(System.Configuration.ConfigurationSettings.AppSettings["ConnStr"]));
+			string sConnection = System.Configuration.ConfigurationSettings.AppSettings["ConnStr"];
             string sSQL = "SELECT * FROM Customers WHERE CustomerID = 'ALFKI'";
 
             //Uses the System.Data.SqlClient namespace

@@ -118,7 +118,7 @@ namespace XMLChapterVB
             }
             catch (Exception oE)
             {
-                lblNews.Text=(oE.Message);
+                lblNews.Text = oE.Message;
             }
             finally
             {

@@ -68,7 +68,7 @@ namespace XMLChapterVB
         {
             //Uses the System.Data.SqlClient namespace
             SqlConnection conn;
-            string sConnection = ((string)(System.Configuration.ConfigurationSettings.AppSettings["ConnStr"]));
+            string sConnection = System.Configuration.ConfigurationSettings.AppSettings["ConnStr"];
            
             string sSQL = "SELECT * FROM Customers WHERE CustomerID = 'ALFKI';";
             SqlDataAdapter da;

@@ -72,9 +72,9 @@ namespace XMLChapterVB
             string sDoc = "http://localhost/XMLChapterVB/Listing1.xml";
             XmlTextReader xReader = null;
             string sDomain, sPassword, sUserName;
-            sUserName = ((string)(System.Configuration.ConfigurationSettings.AppSettings["UID"]));
-            sPassword = ((string)(System.Configuration.ConfigurationSettings.AppSettings["Password"]));
-            sDomain = ((string)(System.Configuration.ConfigurationSettings.AppSettings["Domain"]));
+            sUserName = System.Configuration.ConfigurationSettings.AppSettings["UID"];
+            sPassword = System.Configuration.ConfigurationSettings.AppSettings["Password"];
+            sDomain = System.Configuration.ConfigurationSettings.AppSettings["Domain"];
 
             NetworkCredential myNetworkCredential = new NetworkCredential(sUserName, sPassword, sDomain);
             XmlUrlResolver myResolver = new XmlUrlResolver();
@@ -90,7 +90,7 @@ namespace XMLChapterVB
             }
             catch (Exception ex)
             {
-                lblOutput.Text =("Did NOT parse secured document: " + ex.Message);
+                lblOutput.Text = "Did NOT parse secured document: " + ex.Message;
             }
             finally
             {

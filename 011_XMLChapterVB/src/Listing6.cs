@@ -70,7 +70,7 @@ namespace XMLChapterVB
 
                 xResolver= new XmlUrlResolver();
 
-                myTransform.Load(ixpXSLData, xResolver, (this.GetType().Assembly.Evidence));
+                myTransform.Load(ixpXSLData, xResolver, this.GetType().Assembly.Evidence);
 
                 myTransform.Transform(ixpXMLData, null, sw, xResolver);
 
@@ -89,7 +89,7 @@ namespace XMLChapterVB
         {
             foreach (string sKey in Request.Form.Keys)
             {
-                Response.Write(Server.HtmlEncode(sKey) + "=" + Server.HtmlEncode(Request.Form[sKey].ToString()) + "<br />");
+                Response.Write(Server.HtmlEncode(sKey) + "=" + Server.HtmlEncode(Request.Form[sKey]) + "<br />");
             }
         }
     }

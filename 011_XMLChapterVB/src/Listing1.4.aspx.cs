@@ -60,7 +60,7 @@ namespace XMLChapterVB
 				InitializeComponent();
 			}
 
-		#endregion '
+		#endregion
 		#region " Event Handlers "
 
 			private void Page_Load(System.Object sender, System.EventArgs e)

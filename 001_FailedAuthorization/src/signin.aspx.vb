@@ -42,8 +42,8 @@ Public Class SignIn
         ' becomes "/app/admin".
         Dim fixup As New Regex("/([^/]*)$")
         Dim path As String = fixup.Replace(returnUrl.Split("?"c)(0), "")
-        Dim md As Object = Server.MapPath(path & "/signin.aspx")
-        If File.Exists(CStr(md)) AndAlso String.Compare(CStr(md), Request.PhysicalPath, True) <> 0 Then
+        Dim signInPath As String = Server.MapPath(path & "/signin.aspx")
+        If File.Exists(signInPath) AndAlso String.Compare(signInPath, Request.PhysicalPath, True) <> 0 Then
 
             Dim appPath As New StringBuilder()
             appPath.Append(path)

@@ -15,24 +15,24 @@ Public Class IndieValidatedUserControl
 
   Public ReadOnly Property IsValid() As Boolean
     Get
-      Dim [mybase] As System.Web.UI.WebControls.BaseValidator
+      Dim validator As System.Web.UI.WebControls.BaseValidator
       Dim ctrl As Control
       Dim returnBoolean As Boolean = True
 
-      For Each [mybase] In Me.Page.Validators
+      For Each validator In Me.Page.Validators
         ' Firstly check that the validator really belongs to
         ' the control (by checking the controlToValidate
         ' property of the validator against the names of the
         ' controls on the page)
 
-        ctrl = FindControl([mybase].ControlToValidate)
+        ctrl = FindControl(validator.ControlToValidate)
 
         ' FindControl looks only inside this control, so validators aimed at outside controls are
         ' skipped.
         If Not ctrl Is Nothing Then
-          [mybase].Validate()
+          validator.Validate()
 
-          If Not [mybase].IsValid Then
+          If Not validator.IsValid Then
             returnBoolean = False
           End If
         End If

@@ -26,7 +26,6 @@ Public Class GACSpinBox
   Dim oTextBox As TextBox
   Dim oImageUp As ImageButton
   Dim oImageDown As ImageButton
-  Dim oSpan As HtmlGenericControl
   Dim sCID As String
 #End Region
 
@@ -234,8 +233,7 @@ Public Class GACSpinBox
     Get
       ' If _text does not parse, the property returns MinimumValue, as SetMaxMinValues sets it.
       Try
-        Dim i As Integer = Integer.Parse(_text)
-        Return i
+        Return Integer.Parse(_text)
       Catch
         Return _minvalue
       End Try
@@ -468,8 +466,7 @@ Public Class GACSpinBox
       .Attributes.Add("border", "0")
     End With
     oCell.Controls.Add(oImageUp)
-    Dim oLiteral As New LiteralControl("<br />")
-    oCell.Controls.Add(oLiteral)
+    oCell.Controls.Add(New LiteralControl("<br />"))
 
     oImageDown = New ImageButton
     With oImageDown

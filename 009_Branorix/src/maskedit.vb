@@ -66,7 +66,7 @@ Public Class MaskEdit
         writer.AddAttribute(HtmlTextWriterAttribute.Style, str)
 
         ' add a tooltip
-        NewLine = System.Convert.ToChar(13) & System.Convert.ToChar(10)
+        NewLine = vbCrLf
         tip = Mask
         ' No replacement inserts a character that a later replacement matches, so the tooltip
         ' keeps one bracket pair per code.
@@ -99,12 +99,12 @@ Public Class MaskEdit
     Protected Overrides Sub CreateChildControls()
         ' register script
         If Not Page.IsClientScriptBlockRegistered("BranorixMaskEdit") Then
-            Dim cs As String
-            cs = "/aspnet_client/custom/"
+            Dim scriptPath As String
+            scriptPath = "/aspnet_client/custom/"
             ' The script file must define doKeyDown, doKeyPress, doKeyUp and doFocus.
             Page.RegisterClientScriptBlock("BranorixMaskEdit", _
             "<script language='javascript' src='" _
-            & cs & "maskedit.js'></script>")
+            & scriptPath & "maskedit.js'></script>")
         End If
     End Sub
 End Class

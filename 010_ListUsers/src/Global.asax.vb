@@ -70,11 +70,11 @@ Public Class [Global]
     ' This method is executed whenever the user's session ends (user goes away or times out)
     Sub Session_End(ByVal sender As Object, ByVal e As EventArgs)
 
-        ' when a user's session ends we need to see if this user is either logged in (Authenicated)
+        ' when a user's session ends we need to see if this user is either logged in (Authenticated)
         ' or Anonymous.  If they are logged in, we just discard the session.  They will either have
         ' their authentication cookie expire, or they will logout themselves which means we will
         ' handle the logout elsewhere.  If the user is anonymous, then this user's session just expired
-        ' and we need to decerment our AnonymousUsers counter by 1
+        ' and we need to decrement our AnonymousUsers counter by 1
 
         Application.Lock()
         Dim SignedInUsers As Hashtable = CType(Application("SignedInUsers"), Hashtable)

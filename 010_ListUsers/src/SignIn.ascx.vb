@@ -1,5 +1,4 @@
 Imports System.Web.UI
-Imports System.Web.UI.Control
 Imports System.Web.UI.WebControls
 Imports System.Web.Security
 Imports System.Collections

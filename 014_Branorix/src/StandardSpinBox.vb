@@ -260,7 +260,7 @@ Public Class StandardSpinBox
     Protected Overrides Sub CreateChildControls()
 
         ' prefix for all subcontrol names
-        Dim unique As String = UniqueID & "_"
+        Dim prefix As String = UniqueID & "_"
 
         ' make sure that the max/min values stay in bounds if the
         ' Value or MaximumValue or MinimumValue properties change
@@ -273,7 +273,7 @@ Public Class StandardSpinBox
 
         ' save the value of the textbox so we can check in LoadPostData
         ' for being nothing (not a postback) and something else (another postback)
-        ViewState(unique & "textbox") = _text
+        ViewState(prefix & "textbox") = _text
         ' The saved text has already been clamped, so the next LoadPostData compares the posted
         ' text against what was actually rendered.
         Context.Trace.Write("CreateChildControls:" & UniqueID, _
@@ -365,34 +365,34 @@ Public Class StandardSpinBox
         ' configure issues for the client side support
         '
         ' AutoPostBack?
-        Dim ap As String = "false"
+        Dim postbackFlag As String = "false"
         ' The flag is written as a lowercase JavaScript literal; Boolean.ToString would give
         ' "True".
-        If _autopostback Then ap = "true"
+        If _autopostback Then postbackFlag = "true"
 
         ' standard parameter string
-        Dim s As String = "'" & oTextBox.ClientID & "', " & _
+        Dim parameters As String = "'" & oTextBox.ClientID & "', " & _
                           _minvalue.ToString & ", " & _
                           _maxvalue.ToString & ", " & _
                           _increment.ToString & ", " & _
-                          ap
+                          postbackFlag
 
         ' register the client side script if not already done
         If Not Page.IsClientScriptBlockRegistered("BranorixSpinBox") Then
             ' The script path is rooted at the server, not at the application as the "~" image
             ' URLs are. The block key lets several spin boxes on one page share one include.
             Dim path As String = "/aspnet_client/custom/"
-            Dim cs As String = "<script language='javascript' src='" & path & "spinbox.js'></script>"
-            Page.RegisterClientScriptBlock("BranorixSpinBox", cs)
+            Dim scriptTag As String = "<script language='javascript' src='" & path & "spinbox.js'></script>"
+            Page.RegisterClientScriptBlock("BranorixSpinBox", scriptTag)
         End If
 
         ' add in some client side javascript calls to the controls
-        oImageUp.Attributes.Add("onclick", "return incrementValue(" & s & ")")
+        oImageUp.Attributes.Add("onclick", "return incrementValue(" & parameters & ")")
         ' All four handlers receive the same arguments: textbox ID, minimum, maximum, increment
         ' and postback flag, e.g. 'Spin1_textbox', 0, 99, 1, false.
-        oImageDown.Attributes.Add("onclick", "return decrementValue(" & s & ")")
-        oTextBox.Attributes.Add("onblur", "return checkValue(" & s & ")")
-        oTextBox.Attributes.Add("onkeydown", "return keyDown(event, " & s & ")")
+        oImageDown.Attributes.Add("onclick", "return decrementValue(" & parameters & ")")
+        oTextBox.Attributes.Add("onblur", "return checkValue(" & parameters & ")")
+        oTextBox.Attributes.Add("onkeydown", "return keyDown(event, " & parameters & ")")
 
         ' write trace statements for the property values
         Context.Trace.Write("Property Values", _
@@ -420,27 +420,27 @@ Public Class StandardSpinBox
         ' does not exceed the bounds established by 
         ' the minimum- and maximum-value properties
 
-        Dim x As Integer
+        Dim number As Integer
 
         ' if not a valid number, set it to the minimum number
         Try
             ' Unparsable or empty text falls back to the minimum; with limits 0..99, "abc" becomes
             ' "0" and "150" becomes "99".
-            x = Integer.Parse(_text)
+            number = Integer.Parse(_text)
         Catch
-            x = _minvalue
+            number = _minvalue
         End Try
 
         ' if the number is less than our minimum value, set it
         ' to the minimum value
-        If x < _minvalue Then x = _minvalue
+        If number < _minvalue Then number = _minvalue
 
         ' if the number is greater than our maximum value, set it
         ' to the maximum value
-        If x > _maxvalue Then x = _maxvalue
+        If number > _maxvalue Then number = _maxvalue
 
         ' set the string value for the text control
-        _text = x.ToString
+        _text = number.ToString
     End Sub
 
 #End Region

@@ -22,8 +22,7 @@ Public Class IPAuthenticationModule
         If (app.Context.User Is Nothing) OrElse Not app.Context.User.Identity.IsAuthenticated Then
             Dim id As New IPIdentity(app.Request.UserHostAddress)
             ' An empty role list makes IsInRole false for every role.
-            Dim p As New GenericPrincipal(id, New String() {})  ' if user deals with roles
-            app.Context.User = p
+            app.Context.User = New GenericPrincipal(id, New String() {})  ' if user deals with roles
         End If
     End Sub
 End Class

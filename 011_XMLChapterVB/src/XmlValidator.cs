@@ -40,7 +40,7 @@ namespace XMLChapterVB
 
             try
             {
-                if (_logError == true)
+                if (_logError)
                 {
                     sw = new StreamWriter(_logFile, true, System.Text.Encoding.ASCII);
 
@@ -101,21 +101,16 @@ namespace XMLChapterVB
 
                 if (dtdInfo != null && dtdInfo.Length > 1)
                 {
-                    if (dtdInfo.Length > 0)
-                    {
-                        //create the context
-                        System.Xml.XmlParserContext pc = new System.Xml.XmlParserContext(null, null, dtdInfo[0],
-                             "", dtdInfo[1], "", dtdInfo[1], "", System.Xml.XmlSpace.Default);
-                        xmlReader.MoveToContent();
-                        //create a reader with the text and context
+                    //create the context
+                    System.Xml.XmlParserContext pc = new System.Xml.XmlParserContext(null, null, dtdInfo[0],
+                         "", dtdInfo[1], "", dtdInfo[1], "", System.Xml.XmlSpace.Default);
+                    xmlReader.MoveToContent();
+                    //create a reader with the text and context
 
-                      vReader = new XmlValidatingReader(xmlReader.ReadOuterXml(), System.Xml.XmlNodeType.Element, pc);
-                      vReader.ValidationType = System.Xml.ValidationType.DTD;
-                      //read the DTD that the context names
-                      vReader.XmlResolver = new System.Xml.XmlUrlResolver();
-
-
-                    }
+                    vReader = new XmlValidatingReader(xmlReader.ReadOuterXml(), System.Xml.XmlNodeType.Element, pc);
+                    vReader.ValidationType = System.Xml.ValidationType.DTD;
+                    //read the DTD that the context names
+                    vReader.XmlResolver = new System.Xml.XmlUrlResolver();
                 }
                 else
                 {

@@ -15,7 +15,7 @@ namespace XMLChapterVB
 	public class ConfigFileReader
 	{
 		///<summary>
-		/// Class constractor
+		/// Class constructor
 		///</summary>
 		public ConfigFileReader()
 		{

@@ -74,7 +74,7 @@ namespace XMLChapterVB
 		}
 
 		/// <summary>
-		/// The Session_End event is triggered once a session is abondoned or times out.
+		/// The Session_End event is triggered once a session is abandoned or times out.
 		/// </summary>
 		public void Session_End(Object sender, EventArgs e)
 		{

@@ -71,7 +71,7 @@ namespace XMLChapterVB
 				string strXPath = "/moreovernews/article/harvest_time";
 
 				//Create a string builder object that we use to efficiently
-				//insert the output upon compte
+				//insert the output upon completion
 				StringBuilder sb = new StringBuilder();
 
 				// Create an XML document from the XPath document type, see

@@ -92,7 +92,7 @@ namespace XMLChapterVB
 				// all the headline_text XmlNodes within the /moreovernews/article
 				// XPath.
 				//
-				// Notice that we are refering to the news namespace while 
+				// Notice that we are referring to the news namespace while 
 				// specifying the XPath query.
 				string strLocalNS = "/moreovernews/news:article/headline_text";
 				expr = nav.Compile(strLocalNS);

@@ -86,7 +86,7 @@ namespace XMLChapterVB
 				// Apply the query to select the headline_text nodes within the
 				// /moreovernews/news:article XPath selection.
 				//
-				// Notice that we are refering to the news namespace while 
+				// Notice that we are referring to the news namespace while 
 				// specifying the XPath query.
 				string strLocalNS = "/moreovernews/news:article/headline_text";
 				nodes = xmlDoc.SelectNodes(strLocalNS, nsmgr);
